@@ -6,8 +6,6 @@ Partial Public Class Win
 #Region " Windows Form Designer generated code "
 #End Region
 
-    Private Const CRLF = vbCrLf
-    Public Const CONstr = "packet size=4096;user id=IA_user;data source=dbserver.example;persist security info=True;initial catalog=TTX_Pool;password=<password>"
     '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     '-----------------------------------------------------------------------
     '-----------------------------------------------------------------------

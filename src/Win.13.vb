@@ -8,7 +8,6 @@ Partial Public Class Win
 #Region "Const   & Dim"
 
 #Region "Globals"
-    Public Const CONstr As String = "packet size=4096;user id=app_user;data source=dbserver.example;persist security info=True;initial catalog=TTX_Pool;password=<password>"
 
 #End Region
 

@@ -5,7 +5,6 @@ Option Explicit On
 Imports System.Data.SqlClient
 Partial Public Class Win
     Inherits System.Windows.Forms.Form
-    Public Const CONstr As String = "packet size=4096;user id=<user>;data source=dbserver.example;persist security info=True;initial catalog=TTX_Pool;password=<password>"
 
     '----- Panel PR (Parameters) -----
 

@@ -15,31 +15,6 @@ Partial Public Class Win
     Inherits System.Windows.Forms.Form
 
     ' ================================================================================
-    Public Const S_TIT As String = "GarvaTo"
-    Public Const CONstr As String = "packet size=4096;user id=<db_user>;data source=sqlserver.example;persist security info=True;initial catalog=TTX_Pool;password=<db_password>"
-    ' ================================================================================
-    Private TV_ID As String
-    Private PGnum As Integer
-    Private PGsub As Integer
-    Private PR_ChT_CHG As Boolean
-
-    Public Const Max_PR As Integer = 18
-    Private PRchg() As Boolean
-    Private PR_InitDone As Boolean
-    Private CL_Check As Boolean
-    Private DD_ As Boolean
-
-    Friend WithEvents BPR_Save As System.Windows.Forms.Button
-    Friend WithEvents rTXT As System.Windows.Forms.TextBox
-    Friend WithEvents rREF As System.Windows.Forms.TextBox
-    Friend WithEvents gTXT As System.Windows.Forms.TextBox
-    Friend WithEvents gREF As System.Windows.Forms.TextBox
-    Friend WithEvents yTXT As System.Windows.Forms.TextBox
-    Friend WithEvents yREF As System.Windows.Forms.TextBox
-    Friend WithEvents bTXT As System.Windows.Forms.TextBox
-    Friend WithEvents bREF As System.Windows.Forms.TextBox
-    Friend WithEvents PR_LNKprev As System.Windows.Forms.RichTextBox
-
     ' ================================================================================
     Private Sub rTXT_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rTXT.TextChanged
         Try
@@ -187,8 +162,6 @@ Partial Public Class Win
         End Try
     End Sub
 
-    Friend WithEvents PR_ChT_Int As System.Windows.Forms.TextBox
-    Friend WithEvents PR_ChT As System.Windows.Forms.TextBox
 
     Private Sub PR_ChT_Int_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PR_ChT_Int.TextChanged
         Dim ii As Int16
@@ -331,8 +304,6 @@ Partial Public Class Win
     End Function
 
 #Region "DataView"
-    Friend WithEvents DV_Vazby As System.Windows.Forms.ListView
-    Friend WithEvents DV_Filter As System.Windows.Forms.TreeView
     Private Sub DV_Reload()
         Dim CON As SqlConnection
         Dim CMD As SqlCommand
@@ -449,8 +420,6 @@ Partial Public Class Win
     Public Sub DV_Vazby_Tick()
 
     End Sub
-    Private DV_X As Int32
-    Private DV_Y As Int32
     Private Sub DV_Vazby_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DV_Vazby.MouseMove
         DV_X = e.X : DV_Y = e.Y
     End Sub
@@ -467,9 +436,6 @@ Partial Public Class Win
         Next
         Return Sel
     End Function
-    Private VK_CO As String
-    Private VK_PR As String
-    Private VK_Lev As Integer
     Private Sub DV_Vazby_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DV_Vazby.DoubleClick
         ' Runs only when VK_Lev is 1. VK_CO and VK_PR are the values written to the chosen field.
         If VK_Lev = 1 Then

@@ -3,15 +3,6 @@ Imports System.Data.SqlClient
 Partial Public Class Win
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Separates the INSERT statements of one batch.
-    ''' </summary>
-    Private Const CRLF As String = (Chr(13) & Chr(10))
-
-    Public Const CONstr As String = _
-        "packet size=4096;user id=<db-user>;data source=sqlserver.example;persist security info=True;" & _
-        "initial catalog=TTX_Pool;password=<db-password>"
-
 #Region " Plánované přechody "
 
 #Region " Seznam přechodů "

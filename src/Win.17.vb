@@ -7,12 +7,6 @@ Imports System.Security.Cryptography
 Partial Public Class Win
     Inherits System.Windows.Forms.Form
 
-    Public Const CONstr As String = "packet size=4096;" & _
-                                    "user id=app_user;" & _
-                                    "data source=db.example;" & _
-                                    "persist security info=True;" & _
-                                    "initial catalog=TTX_Pool;" & _
-                                    "password=<password>"
 
 
 

@@ -3,8 +3,6 @@ Imports System.Math
 
 Partial Class Win
     Inherits System.Windows.Forms.Form
-    Private Const CRLF As String = vbCrLf
-    Public Const CONstr As String = "packet size=4096;user id=app_user;data source=dbserver.example;persist security info=True;initial catalog=TTX_Pool;password=YOUR_PASSWORD"
 
 #Region " Windows Form Designer generated code "
 
@@ -241,7 +239,7 @@ Partial Class Win
         Next
         Return D_Min
     End Function
-    Private Function DateMIN(ByVal Dates() As Date) As Date
+    Private Function DateMIN(ByVal ParamArray Dates() As Date) As Date
         ' An empty array returns this start value unchanged.
         Dim D_Min As Date = #1/1/9999#
         For Each D As Date In Dates

@@ -4,7 +4,6 @@ Imports System.Data.SqlClient
 Partial Public Class Win
     Inherits System.Windows.Forms.Form
 
-    Public Const CONstr As String = "packet size=4096;user id=app_user;data source=db.example;persist security info=True;initial catalog=TTX_Pool;password=<password>"
 
 #Region " Windows Form Designer generated code "
 

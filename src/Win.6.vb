@@ -6,12 +6,6 @@ Imports System.Data.SqlClient
 Partial Public Class Win
 	Inherits System.Windows.Forms.Form
 
-    Public Const CONstr As String = "packet size=4096;user id=ttx_app;data source=dbhost.example;persist security info=True;initial catalog=TTX_Pool;password=YOUR_PASSWORD"
-    ''' <summary>
-    ''' S_E1 and S_E2 are the placeholder child texts that stand in for content not yet loaded.
-    ''' </summary>
-    Private Const CRLF As String = vbCrLf, S_E1 As String = "-- magazín", S_E2 As String = "-- rotace"
-    Private Const COC0 As String = "Pův.název", COC1 As String = "Název firmy", COC2 As String = "Popis"
     Public PredefSizes() As Object
 
 #Region " Form Elements "

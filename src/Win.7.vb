@@ -11,10 +11,7 @@ Partial Public Class Win
 #End Region
 
 #Region " Signature "
-    Private Const CRLF As String = ControlChars.NewLine
 
-    Public Const CONstr As String = _
-    "packet size=4096;user id=IA_user;data source=SERVER02;persist security info=True;initial catalog=TTX_Pool;password=<password>"
 
 #End Region
 
@@ -207,9 +204,6 @@ Partial Public Class Win
 
 
     Private FL_CODG_InitDone As Object
-    Private Const COC0 As String = "Pův.název"
-    Private Const COC1 As String = "Název firmy"
-    Private Const COC2 As String = "Popis"
     Private Sub Ident_Reload()
         DI_IdeDG.SuspendLayout()
 

@@ -8,7 +8,6 @@ Partial Public Class Win
 #Region " Windows Form Designer generated code "
 
     '
-    Public Const CONstr As String = "packet size=4096;user id=IA_user;data source=dbserver.example;persist security info=True;initial catalog=TTX_Pool;password=YOUR_PASSWORD"
     '
     '
 #End Region

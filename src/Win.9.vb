@@ -4,7 +4,6 @@ Imports System.Data.SqlClient
 Partial Public Class Win
     Inherits System.Windows.Forms.Form
 
-    Public Const CONstr As String = "packet size=4096;user id=app_user;data source=dbserver.example;persist security info=True;initial catalog=TTX_Pool;password=<password>"
 
 #Region " VLASTNOSTI OKIEN "
 

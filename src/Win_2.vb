@@ -8,7 +8,6 @@ Imports System.Web
 Partial Public Class Win
     Inherits System.Windows.Forms.Form
 
-    Public Const CONstr As String = "packet size=4096;user id=db_user;data source=dbserver.example;persist security info=True;initial catalog=TTX_Pool;password=<password>"
 
     ' ### Def_Vkl ###############################################################################
 
