@@ -31,7 +31,7 @@ Public Class FLogin
     Public Const ActURL As String = "http://www.update-host.example/teletext/admin"
 
     Private Const CRLF As String = Chr(13) + Chr(10)
-    Private Const CONstr As String = "packet size=4096;user id=IA_user;data source=sqlserver.example;persist security info=True;initial catalog=TTX_Pool;password=<DB_PASSWORD>"
+    Private Shared ReadOnly CONstr As String = Win.CONstr
     Public Shared BaseDir As String = ""
     Public Shared PathSeparators() As Char = "\/".ToCharArray()
 

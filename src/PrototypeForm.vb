@@ -83,7 +83,7 @@ Public Class PrototypeForm
         Dim SCD As SqlCommand
         Dim SDR As SqlDataReader
         S_TIT = "GarvaTo"
-        CONstr = "packet size=4096;user id=IA_user;data source=SERVER02;persist security info=True;initial catalog=TTX_Pool;password=YOUR_PASSWORD"
+        CONstr = Win.CONstr
 
         Dim I As Integer
         For I = 0 To PredefSizes.Length - 1 Step 3

@@ -439,7 +439,7 @@ Step0:
             ' Creating the empty file is the signal; False truncates an existing one. On any error
             ' it jumps back and tries again, so the call does not return while the file cannot be
             ' created.
-            Dim SWR As New System.IO.StreamWriter("\\fileserver.example\TTXOnAir\TTX_Controls\" & File & ".ctrl", False)
+            Dim SWR As New System.IO.StreamWriter(Control_Dir & "\" & File & ".ctrl", False)
             SWR.Close()
         Catch ex As Exception
             GoTo Step0

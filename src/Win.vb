@@ -193,10 +193,9 @@ Partial Public Class Win
     Public Const _VER As String = "4.00.26"
     Public Const _VERSION As String = "4.00.26"
     ''' <summary>
-    ''' VB string literals have no escape sequences, so every backslash here is literal. As a Const
-    ''' the share path is compiled in, and moving the share needs a rebuild.
+    ''' The TTX OnAir control folder, a setting (ControlDir) of the program's config file.
     ''' </summary>
-    Private Const Control_Dir As String = "\\SERVER01\TTXOnAir\TTX_Controls"
+    Private Shared ReadOnly Control_Dir As String = System.Configuration.ConfigurationManager.AppSettings("ControlDir")
     Public Const S_TIT As String = "GarvaTo"
     ''' <summary>
     ''' ControlChars.CrLf is a carriage return followed by a line feed, which is the line break
@@ -229,7 +228,7 @@ Partial Public Class Win
     Private FI_Changed As Boolean
     '--------------------------------------------- ADMIN.GLOB -----------------------------------------------
     '----------------------------------------------- CONST ---------------------------------------------
-    Public Const CONstr As String = "packet size=4096;user id=app_user;data source=SERVER02;persist security info=True;initial catalog=TTX_Pool;password=<password>"
+    Public Shared ReadOnly CONstr As String = System.Configuration.ConfigurationManager.ConnectionStrings("TTX_Pool").ConnectionString
     '---------------------------------------------- DEFAULT USER --------------------------------------
     Public Const DefaultName As String = ""
     Public Const DefaultPassword As String = ""
