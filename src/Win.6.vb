@@ -323,6 +323,9 @@ Partial Public Class Win
         I = 0
         ' If no channel is returned, the existing tabs in TCSC and TCVP are left as they are.
         If BJJ.Count > 0 Then
+            ' Mono selects the first page added and raises SelectedIndexChanged before its pair
+            ' exists, so the two tab controls are not synchronised until both are filled.
+            TCTVfree = False
             TCSC.SuspendLayout()
             TCSC.TabPages.Clear()
             TCVP.SuspendLayout()
@@ -356,6 +359,7 @@ Partial Public Class Win
             Next
             TCSC.ResumeLayout()
             TCVP.ResumeLayout()
+            TCTVfree = True
         End If
     End Sub
 
