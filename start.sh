@@ -18,4 +18,4 @@ mkdir -p "/Program Files/Internet Explorer" && cp "$RECORDER" "/Program Files/In
 for I in $(seq 50); do (echo > /dev/tcp/127.0.0.1/1433) 2>/dev/null && break; sleep 0.2; done
 cd src/bin/Debug/net48
 mkdir -p TTX_Controls
-MONO_IOMAP=all http_proxy=http://127.0.0.1:8080 mono GarvaTo.exe
+MONO_IOMAP=all http_proxy=http://127.0.0.1:8080 mono "$PWD/GarvaTo.exe"

@@ -111,6 +111,10 @@ Public Class FLogin
         Dim S() As String
         Dim A() As String
         Try
+            ' The program's folder, where ProgramUpdate puts updater.exe.
+            S = System.Environment.GetCommandLineArgs
+            A = S(0).Split(PathSeparators)
+            BaseDir = S(0).Substring(0, S(0).Length - A(A.Length - 1).Length)
             If ProgramUpdate() Then
                 LI = New FLogin
                 LI.ShowDialog()
@@ -124,9 +128,6 @@ Public Class FLogin
                 MM.ID_Edit = LI.ID_Edit
                 MM.FI_Edit = LI.FI_Edit
                 LI.Dispose()
-                S = System.Environment.GetCommandLineArgs
-                A = S(0).Split(PathSeparators)
-                BaseDir = S(0).Substring(0, S(0).Length - A(A.Length - 1).Length)
                 If Win.OP = "" Then
                     LI.Close()
                     Application.Exit()

@@ -159,7 +159,8 @@ Partial Public Class Win
             fs.Write(bytes, 0, bytes.Length)
             fs.Close()
             Me.WindowState = FormWindowState.Minimized
-            Shell("""C:\Program Files\Internet Explorer\iexplore.exe"" """ & System.IO.Directory.GetCurrentDirectory & "\print.html""", AppWinStyle.NormalFocus, True)
+            ' Started as the shell starts it: Mono's Shell cannot start a path with a drive letter.
+            Process.Start("C:\Program Files\Internet Explorer\iexplore.exe", """" & System.IO.Directory.GetCurrentDirectory & "\print.html""").WaitForExit()
             File.Delete("print.html")
             Me.WindowState = FormWindowState.Maximized
         End If
