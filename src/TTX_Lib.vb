@@ -35,6 +35,8 @@ Namespace Global.TTX_Lib.CommFunc
 
         Public Sub New(ByVal FontName As String, ByVal Style As FontStyle, ByVal FontSize As Single, ByVal CellWidth As Integer, ByVal CellHeight As Integer, ByVal TextX As Integer, ByVal TextY As Integer)
             CellFont = New Font(FontName, FontSize, Style, GraphicsUnit.Pixel)
+            ' Teletext is drawn monospaced: without the font asked for, the system's monospaced one.
+            If CellFont.Name <> FontName Then CellFont = New Font(FontFamily.GenericMonospace, FontSize, Style, GraphicsUnit.Pixel)
             CellW = CellWidth : CellH = CellHeight : OffX = TextX : OffY = TextY
             ' The page holds the national characters as TTXtabset maps them from Windows-1250;
             ' mapping back gives the letter to draw.

@@ -267,7 +267,7 @@ Partial Public Class Win
         End If
     End Sub
 
-    Private Sub StoreSelection(ByVal PGtree As TreeView, ByVal SNT As String, ByVal SNL As Integer)
+    Private Sub StoreSelection(ByVal PGtree As TreeView, ByRef SNT As String, ByRef SNL As Integer)
         If PGtree.Nodes.Count > 0 Then
             If PGtree.SelectedNode IsNot Nothing Then
                 ' The "(prázdný)" placeholder is not a real item, so the selection moves to its
@@ -340,7 +340,7 @@ Partial Public Class Win
             OBJ.EndUpdate()
             OBJ.Nodes(0).Expand()
             ApplyExpansion(OBJ.Nodes(0), SExp)
-            ApplySelection(OBJ, SL, S)
+            ApplySelection(OBJ, S, SL)
         Catch ex As Exception
             SaveLog("Obnov", ex)
         End Try

@@ -477,6 +477,9 @@ JMP1:
 
             ' The schema root never collapses, so the magazine list stays visible.
             If myLevel = 0 Then e.Cancel = True
+            ' As the Windows tree does, a selection inside the collapsing node moves to that node.
+            Dim PGtree As TreeView = CType(sender, TreeView)
+            If Not e.Cancel AndAlso PGtree.SelectedNode IsNot Nothing AndAlso PGtree.SelectedNode.FullPath.StartsWith(e.Node.FullPath & PGtree.PathSeparator) Then PGtree.SelectedNode = e.Node
 
         Catch ebc As Exception
             SaveLog("PGtree_BeforeCollapse", ebc)

@@ -158,8 +158,10 @@ Public Module Harness
         Raise(Target, "OnKeyDown", New KeyEventArgs(K))
     End Sub
 
-    ''' <summary>A private field of the window (its state between events).</summary>
+    ''' <summary>A private field or control of a form (its state between events).</summary>
     Public Function Field(ByVal W As Object, ByVal Name As String) As Object
+        Dim P As PropertyInfo = W.GetType().GetProperty(Name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        If P IsNot Nothing Then Return P.GetValue(W)
         Return W.GetType().GetField(Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(W)
     End Function
 
