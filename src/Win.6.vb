@@ -93,6 +93,8 @@ Partial Public Class Win
             ' The hidden original name allows at most 20 characters.
             IdentTab.Columns(Win.COC0).MaxLength = 20
             IdentTab.Columns(Win.COC0).ColumnMapping = MappingType.Hidden
+            ' A new row has no original name yet; IdentTab_ColumnChanged reads it as text.
+            IdentTab.Columns(Win.COC0).DefaultValue = ""
             IdentTab.Columns.Add(New DataColumn(Win.COC1, GetType(System.String)))
             ' The company name is required and must be unique, so the table rejects empty or
             ' repeated names.

@@ -220,7 +220,7 @@ Partial Public Class Win
         ' The handlers are detached while rows are reloaded so that clearing and refilling the
         ' table is not written back to the database. Removing them first also keeps repeated
         ' reloads from subscribing twice.
-        RemoveHandler IdentTab.ColumnChanged, AddressOf Me.IdentTab_ColumnChanged
+        RemoveHandler IdentTab.ColumnChanging, AddressOf Me.IdentTab_ColumnChanged
         RemoveHandler IdentTab.RowChanged, AddressOf Me.IdentTab_RowChanged
         RemoveHandler IdentTab.RowDeleted, AddressOf Me.IdentTab_RowDeleted
         RemoveHandler IdentTab.RowDeleting, AddressOf Me.IdentTab_RowDeleting
@@ -263,7 +263,7 @@ Partial Public Class Win
 
         Dim view1 As New DataView(IdentTab)
 
-        AddHandler IdentTab.ColumnChanged, AddressOf Me.IdentTab_ColumnChanged
+        AddHandler IdentTab.ColumnChanging, AddressOf Me.IdentTab_ColumnChanged
         AddHandler IdentTab.RowChanged, AddressOf Me.IdentTab_RowChanged
         AddHandler IdentTab.RowDeleted, AddressOf Me.IdentTab_RowDeleted
         AddHandler IdentTab.RowDeleting, AddressOf Me.IdentTab_RowDeleting
