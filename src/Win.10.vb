@@ -25,7 +25,7 @@ Partial Public Class Win : Inherits System.Windows.Forms.Form
         ' Mail failures are swallowed, so reporting an error never raises a new exception in the
         ' caller.
         Try
-            SmtpMail.SmtpServer = System.Configuration.ConfigurationManager.AppSettings("SmtpServer")
+            SmtpMail.SmtpServer = Smtp_Server
             SmtpMail.Send("GarvaTo@mail.example", "support@mail.example", "Ošetřená výjímka", RTXT)
         Catch e As Exception
         End Try

@@ -196,6 +196,8 @@ Partial Public Class Win
     ''' The TTX OnAir control folder, a setting (ControlDir) of the program's config file.
     ''' </summary>
     Private Shared ReadOnly Control_Dir As String = System.Configuration.ConfigurationManager.AppSettings("ControlDir")
+    ' The mail server of the error reports (SaveLog), a setting (SmtpServer) too.
+    Private Shared ReadOnly Smtp_Server As String = System.Configuration.ConfigurationManager.AppSettings("SmtpServer")
     Public Const S_TIT As String = "GarvaTo"
     ''' <summary>
     ''' ControlChars.CrLf is a carriage return followed by a line feed, which is the line break

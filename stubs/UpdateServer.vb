@@ -6,26 +6,36 @@ Public Module UpdateServer
         L.Start()
         Console.WriteLine("Update server stand-in on 127.0.0.1:" & Port & ", announcing " & Version)
         Do
-            Using C As TcpClient = L.AcceptTcpClient()
-                Dim S As NetworkStream = C.GetStream()
-                Dim R As New StreamReader(S, Encoding.ASCII)
-                Dim Request As String = R.ReadLine()
-                While R.ReadLine() <> ""
-                End While
-                Dim Path As String = If(Request, "").Split(" "c).ElementAtOrDefault(1)
-                Dim Body As Byte() = Nothing
-                If Path Is Nothing Then
-                ElseIf Path.EndsWith("/_info.php?view=verid") Then
-                    Body = Encoding.ASCII.GetBytes(Version)
-                ElseIf Path.EndsWith("/updater.exe") Then
-                    Body = File.ReadAllBytes(Updater)
-                End If
-                Console.WriteLine(Request)
-                Dim Head As String = If(Body Is Nothing, "HTTP/1.1 404 Not Found", "HTTP/1.1 200 OK") & vbCrLf &
-                    "Content-Length: " & If(Body, {}).Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf
-                S.Write(Encoding.ASCII.GetBytes(Head))
-                If Body IsNot Nothing Then S.Write(Body)
-            End Using
+            Dim C As TcpClient = L.AcceptTcpClient()
+            Call New Thread(Sub()
+                                Using C
+                                    Try
+                                        Answer(C, Version, Updater)
+                                    Catch ex As IOException
+                                    End Try
+                                End Using
+                            End Sub) With {.IsBackground = True}.Start()
         Loop
+    End Sub
+
+    Private Sub Answer(ByVal C As TcpClient, ByVal Version As String, ByVal Updater As String)
+        Dim S As NetworkStream = C.GetStream()
+        Dim R As New StreamReader(S, Encoding.ASCII)
+        Dim Request As String = R.ReadLine()
+        While R.ReadLine() <> ""
+        End While
+        Dim Path As String = If(Request, "").Split(" "c).ElementAtOrDefault(1)
+        Dim Body As Byte() = Nothing
+        If Path Is Nothing Then
+        ElseIf Path.EndsWith("/_info.php?view=verid") Then
+            Body = Encoding.ASCII.GetBytes(Version)
+        ElseIf Path.EndsWith("/updater.exe") Then
+            Body = File.ReadAllBytes(Updater)
+        End If
+        Console.WriteLine(Request)
+        Dim Head As String = If(Body Is Nothing, "HTTP/1.1 404 Not Found", "HTTP/1.1 200 OK") & vbCrLf &
+            "Content-Length: " & If(Body, {}).Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf
+        S.Write(Encoding.ASCII.GetBytes(Head))
+        If Body IsNot Nothing Then S.Write(Body)
     End Sub
 End Module

@@ -29,6 +29,7 @@ Public Module Harness
     Public Sub Reset()
         If Not Started Then
             Started = True
+            If Directory.Exists(MailDir) Then Array.ForEach(Directory.GetFiles(MailDir), AddressOf File.Delete)
             Dim Data As String = Path.GetTempFileName()
             File.Delete(Data)
             StartStub("tds 14330 """ & Data & """ """ & Path.Combine(Root, "src", "TTX_Pool.sql") & """", 14330)
@@ -49,6 +50,7 @@ Public Module Harness
     ''' <summary>Starts a stand-in of stubs/ and waits until it listens on Port.</summary>
     Public Function StartStub(ByVal Arguments As String, ByVal Port As Integer) As Process
         Dim P As Process = Process.Start(New ProcessStartInfo("dotnet", """" & Path.Combine(Root, "stubs", "bin", "Debug", "net10.0", "Stubs.dll") & """ " & Arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        P.BeginOutputReadLine()
         Stubs.Add(P)
         For I As Integer = 1 To 100
             Try

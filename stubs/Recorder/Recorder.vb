@@ -5,8 +5,8 @@
 ' "Teletextová stránka", as the program looks it up.
 Module Recorder
     Sub Main(ByVal Args As String())
-        ' Started by a Windows path ("C:\Program Files\…"), Mono names it <working folder>/C:/Program Files/…
-        Dim Self As String = Text.RegularExpressions.Regex.Replace(Reflection.Assembly.GetExecutingAssembly().Location, "^.*/[A-Za-z]:/", "/")
+        ' Started by a Windows path ("C:\Program Files\…"), Mono names it <working folder>/C:\Program Files\…
+        Dim Self As String = Text.RegularExpressions.Regex.Replace(Reflection.Assembly.GetExecutingAssembly().Location, "^.*/[A-Za-z]:\\", "/").Replace("\", "/")
         If Args.Length = 1 AndAlso Args(0) = "--register" Then
             Dim Key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\Classes\Teletextová stránka\shell\open\command")
             Key.SetValue("", """" & Self & """ ""%1""")
