@@ -427,10 +427,14 @@ Partial Public Class Win
         '               /////   ROW value   /////
         If CODG_OldCO <> e.Row(COC1) Then
             ' The flag is lowered so that copying the new name into COC0 raises no second database
-            ' write. The copy keeps COC0 as the key used by the next rename or delete.
-            FL_CODG_InitDone = False
-            e.Row(COC0) = e.Row(COC1)
-            FL_CODG_InitDone = True
+            ' write. The copy keeps COC0 as the key used by the next rename or delete. It waits until
+            ' the grid has ended its edit: Mono's DataGrid loses the edit when the row changes within.
+            Dim Row As DataRow = e.Row
+            DI_IdeDG.BeginInvoke(New MethodInvoker(Sub()
+                                                       FL_CODG_InitDone = False
+                                                       Row(COC0) = Row(COC1)
+                                                       FL_CODG_InitDone = True
+                                                   End Sub))
         End If
         '               /////
 

@@ -78,4 +78,17 @@ Public Class StartTests
         Assert.True(Field(LI, "SuperOP"))
         Assert.False(Field(LI, "FI_Edit"))
     End Sub
+    <Fact>
+    Public Sub MainWindowTabsFollowTheUsersRights()
+        Reset()
+        Sql("INSERT INTO Channels VALUES ('Nova', 1); INSERT INTO Channels VALUES ('Sport', 1); INSERT INTO Channels VALUES ('Radio', 0)")
+        Dim Admin As Win = Login()
+        Assert.Equal({"TPM_VP", "TPM_SCH", "TPM_VK", "TPM_RIG"}, Admin.MainTC.TabPages.Cast(Of TabPage).Select(Function(P) P.Name))
+        Assert.Equal({"Nova", "Sport"}, Admin.TCVP.TabPages.Cast(Of TabPage).Select(Function(P) P.Text))
+        Dim Editor As Win = Login(SuperOP:=False, FI_Edit:=True)
+        Assert.Equal({"TPM_VK"}, Editor.MainTC.TabPages.Cast(Of TabPage).Select(Function(P) P.Name))
+        Assert.Equal({"TP_DeVk"}, Editor.TCVK.TabPages.Cast(Of TabPage).Select(Function(P) P.Name))
+        Assert.Contains(Editor.VKR_Define, Editor.TCVKR.TabPages.Cast(Of TabPage))
+        Assert.DoesNotContain(Editor.VKR_IV, Editor.TCVKR.TabPages.Cast(Of TabPage))
+    End Sub
 End Class

@@ -27,12 +27,18 @@ Public Class VkladyTests
         NewRow.EndEdit()
         Assert.Equal({"Nova|treti"}, Rows("SELECT CO_ID, Description FROM [Identity] WHERE CO_ID = 'Nova'"))
         Assert.Equal({"NIL"}, Rows("SELECT PR_ID FROM Vklady WHERE CO_ID = 'Nova'"))
+        ' Once the grid is done, the new row is keyed by its name.
+        Application.DoEvents()
+        NewRow.BeginEdit()
+        NewRow("Název firmy") = "Nova2"
+        NewRow.EndEdit()
+        Assert.Equal({"Nova2|treti"}, Rows("SELECT CO_ID, Description FROM [Identity] WHERE CO_ID LIKE 'Nova%'"))
         ' Renaming drops the characters a name may not hold, and the insertions go with it.
         Dim Firma As DataRowView = V.Cast(Of DataRowView).First(Function(R) CStr(R("Název firmy")) = "Firma")
         Firma.BeginEdit()
         Firma("Název firmy") = "Fi/r:ma*2"
         Firma.EndEdit()
-        Assert.Equal({"Druha", "Firma2", "Nova"}, Rows("SELECT CO_ID FROM [Identity] ORDER BY CO_ID"))
+        Assert.Equal({"Druha", "Firma2", "Nova2"}, Rows("SELECT CO_ID FROM [Identity] ORDER BY CO_ID"))
         Assert.Equal({"Firma2|Jaro", "Firma2|NIL"}, Rows("SELECT CO_ID, PR_ID FROM Vklady WHERE CO_ID = 'Firma2' ORDER BY PR_ID"))
     End Sub
 
