@@ -112,7 +112,7 @@ Namespace Global.TTX_Lib.CommFunc
                 If Tall And R < ToRow Then
                     For C = 0 To 39
                         Cell = Cells(R * 40 + C)
-                        If (Cell And C_Top) = 0 Then Cell = (Cell And &H7700) Or &H20 Else Cell = Cell Xor C_Top Or C_Bottom
+                        If (Cell And C_Top) = 0 Then Cell = (Cell And &H7700) Or &H20 Else Cell = (Cell And Not C_Top) Or C_Bottom
                         Cells((R + 1) * 40 + C) = Cell
                     Next
                     R += 1
