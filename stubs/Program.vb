@@ -22,4 +22,21 @@ Module Program
                 SmtpServer.Listen(CInt(Args(1)), Args(2))
         End Select
     End Sub
+
+    ''' <summary>Serves each connection to 127.0.0.1:Port on a thread of its own.</summary>
+    Public Sub Accept(ByVal Port As Integer, ByVal Serve As Action(Of TcpClient))
+        Dim L As New TcpListener(IPAddress.Loopback, Port)
+        L.Start()
+        Do
+            Dim C As TcpClient = L.AcceptTcpClient()
+            Call New Thread(Sub()
+                                Using C
+                                    Try
+                                        Serve(C)
+                                    Catch ex As IOException
+                                    End Try
+                                End Using
+                            End Sub) With {.IsBackground = True}.Start()
+        Loop
+    End Sub
 End Module

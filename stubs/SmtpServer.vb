@@ -2,20 +2,8 @@
 Public Module SmtpServer
     Public Sub Listen(ByVal Port As Integer, ByVal Folder As String)
         Directory.CreateDirectory(Folder)
-        Dim L As New TcpListener(IPAddress.Loopback, Port)
-        L.Start()
         Console.WriteLine("SMTP stand-in on 127.0.0.1:" & Port & ", mails to " & Folder)
-        Do
-            Dim C As TcpClient = L.AcceptTcpClient()
-            Call New Thread(Sub()
-                                Using C
-                                    Try
-                                        Talk(C, Folder)
-                                    Catch ex As IOException
-                                    End Try
-                                End Using
-                            End Sub) With {.IsBackground = True}.Start()
-        Loop
+        Program.Accept(Port, Sub(C) Talk(C, Folder))
     End Sub
 
     Private Sub Talk(ByVal C As TcpClient, ByVal Folder As String)

@@ -13,36 +13,24 @@ Public Class TdsServer
     End Sub
 
     Public Sub Listen(ByVal Port As Integer)
-        Dim L As New TcpListener(IPAddress.Loopback, Port)
-        L.Start()
         Console.WriteLine("TDS stand-in listening on 127.0.0.1:" & Port)
-        Do
-            Dim Client As TcpClient = L.AcceptTcpClient()
-            Dim T As New Thread(Sub() Serve(Client))
-            T.IsBackground = True
-            T.Start()
-        Loop
+        Program.Accept(Port, AddressOf Serve)
     End Sub
 
     Private Sub Serve(ByVal Client As TcpClient)
-        Using Client
-            Dim S As NetworkStream = Client.GetStream()
-            Try
-                Do
-                    Dim Type As Byte
-                    Dim Data As Byte() = ReadMessage(S, Type)
-                    If Data Is Nothing Then Exit Do
-                    Select Case Type
-                        Case &H12 : Send(S, PreLogin())
-                        Case &H10 : Send(S, LoginAck())
-                        Case &H1 : Send(S, Answer(Text(Data, Skip(Data), Data.Length), Nothing, False))
-                        Case &H3 : Send(S, Rpc(Data))
-                        Case &H6 : Send(S, Done(&HFD, &H20, 0, 0))
-                    End Select
-                Loop
-            Catch ex As IOException
-            End Try
-        End Using
+        Dim S As NetworkStream = Client.GetStream()
+        Do
+            Dim Type As Byte
+            Dim Data As Byte() = ReadMessage(S, Type)
+            If Data Is Nothing Then Exit Do
+            Select Case Type
+                Case &H12 : Send(S, PreLogin())
+                Case &H10 : Send(S, LoginAck())
+                Case &H1 : Send(S, Answer(Text(Data, Skip(Data), Data.Length), Nothing, False))
+                Case &H3 : Send(S, Rpc(Data))
+                Case &H6 : Send(S, Done(&HFD, &H20, 0, 0))
+            End Select
+        Loop
     End Sub
 
     ' ---------------------------------------------------------------- packets
@@ -292,7 +280,8 @@ Public Class TdsServer
                 Case "datetime" : W.Write(New Byte() {&H6F, 8})
                 Case Else
                     ' nvarchar(4000), or nvarchar(max) when a value is longer.
-                    Long_(C) = R.Rows.Exists(Function(Row) Not IsDBNull(Row(C)) AndAlso CStr(Row(C)).Length > 4000)
+                    Dim Col As Integer = C
+                    Long_(C) = R.Rows.Exists(Function(Row) Not IsDBNull(Row(Col)) AndAlso CStr(Row(Col)).Length > 4000)
                     W.Write(CByte(&HE7)) : W.Write(CUShort(If(Long_(C), &HFFFF, 8000))) : W.Write(Collation)
             End Select
             W.Write(BVarChar(R.Columns(C).Name))

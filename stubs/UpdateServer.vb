@@ -2,20 +2,8 @@
 ' …/_info.php?view=verid with the version it is told to announce and …/updater.exe with the file given.
 Public Module UpdateServer
     Public Sub Listen(ByVal Port As Integer, ByVal Version As String, ByVal Updater As String)
-        Dim L As New TcpListener(IPAddress.Loopback, Port)
-        L.Start()
         Console.WriteLine("Update server stand-in on 127.0.0.1:" & Port & ", announcing " & Version)
-        Do
-            Dim C As TcpClient = L.AcceptTcpClient()
-            Call New Thread(Sub()
-                                Using C
-                                    Try
-                                        Answer(C, Version, Updater)
-                                    Catch ex As IOException
-                                    End Try
-                                End Using
-                            End Sub) With {.IsBackground = True}.Start()
-        Loop
+        Program.Accept(Port, Sub(C) Answer(C, Version, Updater))
     End Sub
 
     Private Sub Answer(ByVal C As TcpClient, ByVal Version As String, ByVal Updater As String)

@@ -64,6 +64,14 @@ Public Module Harness
         Throw New TimeoutException(Arguments)
     End Function
 
+    ''' <summary>Waits up to ten seconds for what another process does.</summary>
+    Public Sub WaitFor(ByVal Done As Func(Of Boolean))
+        For I As Integer = 1 To 100
+            If Done() Then Return
+            Threading.Thread.Sleep(100)
+        Next
+    End Sub
+
     ''' <summary>Runs T-SQL on TTX_Pool; returns the first value it selects.</summary>
     Public Function Sql(ByVal Batch As String) As Object
         Using C As New SqlConnection(Win.CONstr)

@@ -110,10 +110,7 @@ Public Class LinkTests
         File.Delete(Log)
         W.DeVkTV.SelectedNode = Node(W.DeVkTV, "Firma", "Jaro")
         Raise(W.DeVkTV, "OnDoubleClick")
-        For I As Integer = 1 To 100
-            If File.Exists(Log) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
+        WaitFor(Function() File.Exists(Log))
         Assert.Equal("-u admin -p heslo -o Firma Jaro" & vbLf, File.ReadAllText(Log))
         Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Classes\Teletextová stránka")
         Raise(W.DeVkTV, "OnDoubleClick")
@@ -137,11 +134,7 @@ Public Class LinkTests
         Dim W As Win = Open()
         Dim Before As Integer = Directory.GetFiles(MailDir).Length
         W.ListSQL_Column("TV_ID", "Neni")
-        ' The mail goes out at its own pace.
-        For I As Integer = 1 To 300
-            If Directory.GetFiles(MailDir).Length > Before Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
+        WaitFor(Function() Directory.GetFiles(MailDir).Length > Before)
         Dim Mail As String = File.ReadAllText(Directory.GetFiles(MailDir).OrderBy(Function(F) F).Last())
         Assert.Contains("To: <support@mail.example>", Mail)
         Assert.Contains("SqlException", Mail)

@@ -89,6 +89,7 @@ Public Class SchemaTests
         Dim W As Win = Open()
         SelectPage(W, "Magazín 1", "100", "100A")
         Assert.Equal({"Titulka", "Zpravy", "101", "10:05"}, {W.PR_name.Text, W.rTXT.Text, W.rREF.Text, W.PR_ChT.Text})
+        Assert.Equal("   Zpravy ", W.PR_LNKprev.Text)
         Assert.False(W.BPR_Save.Enabled)
         W.PR_name.Text = "Zpravy dne"
         Assert.Equal(Color.LightYellow, W.PR_name.BackColor)
@@ -99,6 +100,10 @@ Public Class SchemaTests
         Assert.Equal(Color.White, W.PR_name.BackColor)
         Assert.False(W.BPR_Save.Enabled)
         Assert.True(File.Exists(Path.Combine(ControlDir, "plan_Nova.ctrl")))
+        ' The link line follows the links.
+        W.gTXT.Text = "Sport"
+        W.gREF.Text = "200"
+        Assert.Equal("   Zpravy   Sport ", W.PR_LNKprev.Text)
     End Sub
 
     <Fact>

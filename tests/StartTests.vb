@@ -53,10 +53,7 @@ Public Class StartTests
         Answer("Yes")
         Assert.False(FLogin.ProgramUpdate(), String.Join(";", Messages))
         Server.Kill()
-        For I As Integer = 1 To 100
-            If File.Exists(Log) Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
+        WaitFor(Function() File.Exists(Log))
         Assert.Equal("GarvaTo Admin" & vbLf, File.ReadAllText(Log))
     End Sub
 
