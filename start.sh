@@ -2,7 +2,7 @@
 # Starts GarvaTo under the current DISPLAY with the stand-ins of stubs/ (see README.md):
 # SQL Server on 127.0.0.1:1433 (data in $TTX_DATA), the update server on 127.0.0.1:8080 through
 # http_proxy (announcing $TTX_VERSION), the mail server on 127.0.0.1:25 (mails in ./mail), the
-# teletext editor and the browser.
+# teletext editor and the browser. The program runs in the Czech culture of its users (cs-CZ).
 set -e
 cd "$(dirname "$0")"
 ROOT=$PWD
@@ -18,4 +18,4 @@ mkdir -p "/Program Files/Internet Explorer" && cp "$RECORDER" "/Program Files/In
 for I in $(seq 50); do (echo > /dev/tcp/127.0.0.1/1433) 2>/dev/null && break; sleep 0.2; done
 cd src/bin/Debug/net48
 mkdir -p TTX_Controls
-MONO_IOMAP=all http_proxy=http://127.0.0.1:8080 mono "$PWD/GarvaTo.exe"
+LANG=cs_CZ.UTF-8 MONO_IOMAP=all http_proxy=http://127.0.0.1:8080 mono "$PWD/GarvaTo.exe"

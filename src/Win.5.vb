@@ -1930,7 +1930,9 @@ Partial Public Class Win
         '
         Me.DVR_Show.Location = New System.Drawing.Point(16, 256)
         Me.DVR_Show.Name = "DVR_Show"
-        Me.DVR_Show.Size = New System.Drawing.Size(104, 16)
+        ' 17 px, not 16: Mono draws no text in a check box lower than its font's line (17 px for
+        ' Verdana's fallback).
+        Me.DVR_Show.Size = New System.Drawing.Size(104, 17)
         Me.DVR_Show.TabIndex = 13
         Me.DVR_Show.Text = "Zobrazeno"
         '
@@ -2880,7 +2882,9 @@ Partial Public Class Win
         Me.URVkRi_LockedInfo.Font = New System.Drawing.Font("Verdana", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
         Me.URVkRi_LockedInfo.Location = New System.Drawing.Point(232, 32)
         Me.URVkRi_LockedInfo.Name = "URVkRi_LockedInfo"
-        Me.URVkRi_LockedInfo.Size = New System.Drawing.Size(200, 16)
+        ' 17 px, not 16: Mono draws no text in a label lower than its font's line (17 px for
+        ' Verdana's fallback).
+        Me.URVkRi_LockedInfo.Size = New System.Drawing.Size(200, 17)
         Me.URVkRi_LockedInfo.TabIndex = 7
         Me.URVkRi_LockedInfo.Text = "Funkce vypnuta"
         Me.URVkRi_LockedInfo.TextAlign = System.Drawing.ContentAlignment.MiddleCenter

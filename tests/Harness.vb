@@ -25,8 +25,11 @@ Public Module Harness
         Return D
     End Function
 
-    ''' <summary>Starts the stand-ins and the dialog watcher once, then empties the data.</summary>
+    ''' <summary>Starts the stand-ins and the dialog watcher once, then empties the data. The test runs in
+    ''' the Czech culture of the program's users, as start.sh starts it (LANG=cs_CZ.UTF-8).</summary>
     Public Sub Reset()
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("cs-CZ")
+        Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
         If Not Started Then
             Started = True
             If Directory.Exists(MailDir) Then Array.ForEach(Directory.GetFiles(MailDir), AddressOf File.Delete)

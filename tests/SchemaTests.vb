@@ -22,6 +22,7 @@ Public Class SchemaTests
         Sql("INSERT INTO Channels VALUES ('Nova', 1); INSERT INTO Channels VALUES ('Radio', 0);" &
             "INSERT INTO [Schema] VALUES ('Nova', 'Den'); INSERT INTO [Schema] VALUES ('Nova', 'Noc'); INSERT INTO [Schema] VALUES ('Radio', 'R');" &
             "INSERT INTO [Plan] (TV_ID, SCH_ID, DateFrom, DateTo, TimeFrom, TimeTo, Sa, Su) VALUES ('Nova', 'Den', CONVERT(DATETIME, '2006-01-01', 102), CONVERT(DATETIME, '2100-01-01', 102), 360, 1320, 0, 0);" &
+            "INSERT INTO [Plan] (TV_ID, SCH_ID, DateFrom, DateTo) VALUES ('Nova', 'Noc', CONVERT(DATETIME, '2024-03-15', 102), CONVERT(DATETIME, '2024-12-31', 102));" &
             "INSERT INTO Pages (TV_ID, SCH_ID, PageNum, PageSubNum, SourceDir, SourceFile, Name, RLinkText, RLink, ChangingTime) VALUES ('Nova', 'Den', 100, 1, '" & Pages & "', 'P100A.pg', 'Titulka', 'Zpravy', 101, 605);" &
             "INSERT INTO Pages (TV_ID, SCH_ID, PageNum, PageSubNum, SourceDir, SourceFile, Name, FlyInterval) VALUES ('Nova', 'Den', 100, 2, '" & Pages & "', 'P100B.pg', 'Titulka', 5);" &
             "INSERT INTO Pages (TV_ID, SCH_ID, PageNum, PageSubNum, SourceDir, SourceFile) VALUES ('Nova', 'Den', 101, 1, '" & Pages & "', 'P101A.pg');" &
@@ -61,6 +62,8 @@ Public Class SchemaTests
         Assert.Equal({"Den", "360", "1320"}, {Row("Schéma"), Row("Čas od"), Row("Čas do")})
         Assert.Equal({Win.CZbool.Ano, Win.CZbool.Ne}, {CType(Row("Po"), Win.CZbool), CType(Row("Ne"), Win.CZbool)})
         Assert.Equal(#1/1/2006#, Row("Platnost od"))
+        ' Read day first, as the users' Czech culture writes it.
+        Assert.Equal({#3/15/2024#, #12/31/2024#}, {Plan(1)("Platnost od"), Plan(1)("Platnost do")})
     End Sub
 
     <Fact>

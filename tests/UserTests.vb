@@ -52,14 +52,20 @@ Public Class UserTests
         Answer("zitra", "OK")
         W.URVkRi_IDLock.PerformClick()
         Assert.Equal({"Neplatný formát data a času."}, Messages)
-        Answer("2099-01-02 10:00:00")
+        ' The offered date, now, locks until a moment already past.
+        Answer("OK")
         W.URVkRi_IDLock.PerformClick()
-        Assert.Equal(#1/2/2099 10:00:00 AM#, Sql("SELECT LockedTo FROM Users WHERE UserName = 'PETR'"))
-        Assert.Equal("2.1.2099 10:00:00", W.URVkRi_LockedInfo.Text)
+        Assert.Equal(Today, CDate(Sql("SELECT LockedTo FROM Users WHERE UserName = 'PETR'")).Date)
+        Assert.Equal("Funkce vypnuta", W.URVkRi_LockedInfo.Text)
+        ' Typed as the prompt asks: den.mesic.rok hod:min:sec.
+        Answer("15.1.2099 10:00:00")
+        W.URVkRi_IDLock.PerformClick()
+        Assert.Equal(#1/15/2099 10:00:00 AM#, Sql("SELECT LockedTo FROM Users WHERE UserName = 'PETR'"))
+        Assert.Equal("15.1.2099 10:00:00", W.URVkRi_LockedInfo.Text)
         Assert.True(W.URVkRi_IDUnlock.Enabled)
         W.URVkRi_Users.SelectedItem = "admin"
         W.URVkRi_Users.SelectedItem = "petr"
-        Assert.Equal("2.1.2099 10:00:00", W.URVkRi_LockedInfo.Text)
+        Assert.Equal("15.1.2099 10:00:00", W.URVkRi_LockedInfo.Text)
         W.URVkRi_IDUnlock.PerformClick()
         Assert.Equal(DBNull.Value, Sql("SELECT LockedTo FROM Users WHERE UserName = 'PETR'"))
         Assert.Equal("Funkce vypnuta", W.URVkRi_LockedInfo.Text)
