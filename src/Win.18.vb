@@ -410,6 +410,24 @@ Partial Class Win
         End If
     End Sub
     Private Sub MISc_Create_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MISc_Create.Click
+        ' TCVP and TCSC are kept on the same channel, so TCSC's tab is the channel of either menu.
+        If TCSC.SelectedTab Is Nothing Then Exit Sub
+        Dim TV As String = TCSC.SelectedTab.Text
+        Dim SCH As String = SCHInputBox("Zadejte název nového schématu", "Založení schématu", "", -1, -1)
+        If SCH = "" Then Exit Sub
+        Dim conn As SqlConnection
+        Try
+            conn = New SqlConnection(CONstr) : conn.Open()
+            Dim comm As New SqlCommand("INSERT INTO [Schema] (TV_ID, SCH_ID) VALUES (@TV, @SCH)", conn)
+            comm.Parameters.AddWithValue("@TV", TV)
+            comm.Parameters.AddWithValue("@SCH", SCH)
+            comm.ExecuteNonQuery()
+        Catch ex As Exception
+            SaveLog("MISc_Create_Click", ex)
+        Finally
+            conn.Close()
+        End Try
+        SCH_Reload(CType(TCSC.SelectedTab.Controls(0), TabControl), TV, Reload:=True)
     End Sub
     Private Sub TCVKR_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TCVKR.SelectedIndexChanged
         VKR_Reload()

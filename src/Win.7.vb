@@ -592,7 +592,7 @@ Partial Public Class Win
                 If Not TC.SelectedTab Is Nothing Then
                     TV_ID = TC.SelectedTab.Text
                     PLAN_Start(TC.SelectedTab, CType(TC.SelectedTab.Controls(0), DataGrid), TV_ID)
-                    SCH_Reload(CType(TCSC.SelectedTab.Controls(0), TabControl), TV_ID, False)
+                    SCH_Reload(CType(TCSC.TabPages(TC.SelectedIndex).Controls(0), TabControl), TV_ID, False)
                 End If
             End If
         End If

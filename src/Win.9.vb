@@ -380,7 +380,7 @@ Partial Public Class Win
 
             ' Pri stanovani intervalov, sa novy zaznam nema vymazavat
             If PL_InitDone Then
-                dID = e.Row.Item(6)
+                dID = e.Row.Item(12)
             End If
         Catch ex As Exception
             SaveLog("MyTable_RowDeleting", ex)
@@ -388,9 +388,65 @@ Partial Public Class Win
     End Sub
 
     Private Sub MyTable_RowDeleted(ByVal sender As Object, ByVal e As DataRowChangeEventArgs)
+        If Not PL_InitDone Then Exit Sub
+        Dim Conn As SqlConnection
+        Try
+            TraceStep("RowDeleted")
+            Conn = New SqlConnection(CONstr)
+            Conn.Open()
+            Dim Comm As New SqlCommand("DELETE FROM [Plan] WHERE IID=@ID", Conn)
+            Comm.Parameters.AddWithValue("@ID", dID)
+            Comm.ExecuteNonQuery()
+        Catch ex As Exception
+            SaveLog("MyTable_RowDeleted", ex)
+        Finally
+            Conn.Close()
+        End Try
+        CreateControlFile("plan_" & TCVP.SelectedTab.Text)
     End Sub
 
     Private Sub MyTable_RowChanged(ByVal sender As Object, ByVal e As DataRowChangeEventArgs)
+        If Not PL_InitDone Then Exit Sub
+        Dim Conn As SqlConnection
+        Dim Comm As SqlCommand
+        Dim I As Integer
+        Try
+            TraceStep("RowChanged")
+            Conn = New SqlConnection(CONstr)
+            Conn.Open()
+            ' A row without its IID (0) is new. Column order as in PLAN_Col.
+            If e.Row.Item(12) = 0 Then
+                Comm = New SqlCommand("INSERT INTO [Plan] (TV_ID, SCH_ID, DateFrom, DateTo, TimeFrom, TimeTo, Mo, Tu, We, Th, Fr, Sa, Su) VALUES " & _
+                    "(@TV, @SCH, @DF, @DT, @TF, @TT, @D5, @D6, @D7, @D8, @D9, @D10, @D11); SELECT SCOPE_IDENTITY()", Conn)
+            Else
+                Comm = New SqlCommand("UPDATE [Plan] SET SCH_ID=@SCH, DateFrom=@DF, DateTo=@DT, TimeFrom=@TF, TimeTo=@TT, " & _
+                    "Mo=@D5, Tu=@D6, We=@D7, Th=@D8, Fr=@D9, Sa=@D10, Su=@D11 WHERE IID=@ID", Conn)
+                Comm.Parameters.AddWithValue("@ID", e.Row.Item(12))
+            End If
+            Comm.Parameters.AddWithValue("@TV", TCVP.SelectedTab.Text)
+            Comm.Parameters.AddWithValue("@SCH", e.Row.Item(2))
+            Comm.Parameters.AddWithValue("@DF", e.Row.Item(0))
+            Comm.Parameters.AddWithValue("@DT", e.Row.Item(1))
+            Comm.Parameters.AddWithValue("@TF", CShort(e.Row.Item(3)))
+            Comm.Parameters.AddWithValue("@TT", CShort(e.Row.Item(4)))
+            For I = 5 To 11
+                Comm.Parameters.AddWithValue("@D" & I, e.Row.Item(I) = CZbool.Ano)
+            Next
+            If e.Row.Item(12) = 0 Then
+                ' The new row holds its IID; the flag keeps this change from being written again.
+                PL_InitDone = False
+                e.Row.Item(12) = Comm.ExecuteScalar()
+                PL_InitDone = True
+            Else
+                Comm.ExecuteNonQuery()
+            End If
+        Catch ex As Exception
+            PL_InitDone = True
+            SaveLog("MyTable_RowChanged", ex)
+        Finally
+            Conn.Close()
+        End Try
+        CreateControlFile("plan_" & TCVP.SelectedTab.Text)
     End Sub
 
     Private Sub PLAN_Start(ByVal TP As TabPage, ByRef DG As DataGrid, ByVal TV As String)

@@ -1,6 +1,6 @@
 ' Stand-in for Microsoft SQL Server, part 2: runs the T-SQL that the program sends on SQLite
-' (Microsoft.Data.Sqlite). It rewrites only what SQLite does not read itself: ISNULL, CONVERT(DATETIME, …),
-' string concatenation with +, N'…', IDENTITY columns, the servers' case-insensitive text, and batches
+' (Microsoft.Data.Sqlite). It rewrites only what SQLite does not read itself: ISNULL, SCOPE_IDENTITY, CONVERT(DATETIME,
+' …), string concatenation with +, N'…', IDENTITY columns, the servers' case-insensitive text, and batches
 ' whose statements are not separated. DATETIME values are kept as 'yyyy-MM-dd HH:mm:ss.fff' text.
 
 ''' <summary>A column of a result: its name and the SQL Server type it is sent as.</summary>
@@ -184,6 +184,9 @@ Public Class TSql
                 Out.Add(Code(I).Substring(1))
             ElseIf W = "ISNULL" And Next_(Code, I) = "(" Then
                 Out.Add("IFNULL")
+            ElseIf W = "SCOPE_IDENTITY" And Next_(Code, I) = "(" Then
+                ' The key that the batch's last INSERT gave.
+                Out.Add("last_insert_rowid")
             ElseIf W = "CONVERT" And I + 7 < Code.Count AndAlso Code(I + 2).ToUpperInvariant() = "DATETIME" AndAlso Code(I + 4).StartsWith("'") Then
                 ' CONVERT(DATETIME, '…', 102)
                 Out.Add("'" & ParseDate(Code(I + 4).Trim("'"c)).ToString(DateFormat) & "'")

@@ -2,7 +2,7 @@
 Public Class SchemaTests
     Private Shared ReadOnly Pages As String = Path.Combine(Path.GetTempPath(), "garvato-pages")
 
-    ''' <summary>Channel Nova (TTX) with schemas Den and Noc, Radio without teletext; page 100 with two
+    ''' <summary>Channel Nova (TTX) with schemas Den and Noc, Sport (TTX) with none, Radio without teletext; page 100 with two
     ''' subpages whose files exist, 101 whose file is missing, 300 in a date folder.</summary>
     Private Shared Function Open() As Win
         Reset()
@@ -19,7 +19,7 @@ Public Class SchemaTests
         File.WriteAllBytes(Path.Combine(Pages, "P100A.pg"), Page)
         File.WriteAllBytes(Path.Combine(Pages, "P100B.pg"), Page)
         File.Delete(Path.Combine(Pages, "P101A.pg"))
-        Sql("INSERT INTO Channels VALUES ('Nova', 1); INSERT INTO Channels VALUES ('Radio', 0);" &
+        Sql("INSERT INTO Channels VALUES ('Nova', 1); INSERT INTO Channels VALUES ('Sport', 1); INSERT INTO Channels VALUES ('Radio', 0);" &
             "INSERT INTO [Schema] VALUES ('Nova', 'Den'); INSERT INTO [Schema] VALUES ('Nova', 'Noc'); INSERT INTO [Schema] VALUES ('Radio', 'R');" &
             "INSERT INTO [Plan] (TV_ID, SCH_ID, DateFrom, DateTo, TimeFrom, TimeTo, Sa, Su) VALUES ('Nova', 'Den', CONVERT(DATETIME, '2006-01-01', 102), CONVERT(DATETIME, '2100-01-01', 102), 360, 1320, 0, 0);" &
             "INSERT INTO [Plan] (TV_ID, SCH_ID, DateFrom, DateTo) VALUES ('Nova', 'Noc', CONVERT(DATETIME, '2024-03-15', 102), CONVERT(DATETIME, '2024-12-31', 102));" &
@@ -56,7 +56,7 @@ Public Class SchemaTests
     Public Sub PlansShowEveryTeletextChannelWithItsPlans()
         Dim W As Win = Open()
         W.MainTC.SelectedTab = W.TPM_VP
-        Assert.Equal({"Nova"}, W.TCVP.TabPages.Cast(Of TabPage).Select(Function(P) P.Text))
+        Assert.Equal({"Nova", "Sport"}, W.TCVP.TabPages.Cast(Of TabPage).Select(Function(P) P.Text))
         Dim Plan As DataView = CType(W.TCVP.TabPages(0).Controls(0), DataGrid).DataSource
         Dim Row As DataRowView = Plan(0)
         Assert.Equal({"Den", "360", "1320"}, {Row("Schéma"), Row("Čas od"), Row("Čas do")})
@@ -64,6 +64,47 @@ Public Class SchemaTests
         Assert.Equal(#1/1/2006#, Row("Platnost od"))
         ' Read day first, as the users' Czech culture writes it.
         Assert.Equal({#3/15/2024#, #12/31/2024#}, {Plan(1)("Platnost od"), Plan(1)("Platnost do")})
+        ' Sport's plans, then Nova's again: Sport keeps its own (no) schemas.
+        W.TCVP.SelectedIndex = 1
+        Assert.Equal(0, CType(W.TCVP.SelectedTab.Controls(0), DataGrid).DataSource.Count)
+        W.TCVP.SelectedIndex = 0
+        Assert.Equal(0, CType(CType(Field(W, "TCSC"), TabControl).TabPages(1).Controls(0), TabControl).TabPages.Count)
+    End Sub
+
+    <Fact>
+    Public Sub PlanRowsAddedChangedAndDeletedInTheGridAreWrittenToThePlan()
+        Dim W As Win = Open()
+        W.MainTC.SelectedTab = W.TPM_VP
+        Dim Plan As DataView = CType(W.TCVP.TabPages(0).Controls(0), DataGrid).DataSource
+        ' A new row from the defaults, its schema typed, its times and a day changed.
+        Dim NewRow As DataRowView = Plan.AddNew()
+        NewRow("Schéma") = "Noc" : NewRow("Čas od") = "1320" : NewRow("Ne") = Win.CZbool.Ne
+        NewRow.EndEdit()
+        Assert.Equal(Sql("SELECT MAX(IID) FROM [Plan]"), CInt(NewRow("ID")))
+        NewRow.BeginEdit() : NewRow("Čas do") = "1430" : NewRow.EndEdit()
+        Plan(0).BeginEdit() : Plan(0)("Platnost do") = #12/31/2099# : Plan(0).EndEdit()
+        Plan(1).Delete()
+        Assert.Equal({"Den|360|1320|True|False", "Noc|1320|1430|True|False"}, Rows("SELECT SCH_ID, TimeFrom, TimeTo, Mo, Su FROM [Plan] ORDER BY IID"))
+        Assert.Equal({#12/31/2099#, #1/1/2006#}, {Sql("SELECT DateTo FROM [Plan] WHERE SCH_ID = 'Den'"), Sql("SELECT DateFrom FROM [Plan] WHERE SCH_ID = 'Noc'")})
+        Assert.True(File.Exists(Path.Combine(ControlDir, "plan_Nova.ctrl")))
+        ' Another channel and back: the grid reads the plans again.
+        W.TCVP.SelectedIndex = 1
+        W.TCVP.SelectedIndex = 0
+        Plan = CType(W.TCVP.TabPages(0).Controls(0), DataGrid).DataSource
+        Assert.Equal({"Den|1320", "Noc|1430"}, Plan.Cast(Of DataRowView).Select(Function(R) R("Schéma") & "|" & R("Čas do")))
+    End Sub
+
+    <Fact>
+    Public Sub AnEmptySchemaIsCreatedForTheChannelOfTheTab()
+        Dim W As Win = Open()
+        Dim Schemas As TabControl = CType(Field(W, "TCSC"), TabControl).SelectedTab.Controls(0)
+        Answer("Cancel")
+        W.MISc_Create.PerformClick()
+        Answer("Vikend")
+        W.MISc_Create.PerformClick()
+        Assert.Equal({"Den", "Noc", "Vikend"}, Rows("SELECT SCH_ID FROM [Schema] WHERE TV_ID = 'Nova' ORDER BY SCH_ID"))
+        Assert.Equal({"Den", "Noc", "Vikend"}, Schemas.TabPages.Cast(Of TabPage).Select(Function(P) P.Text))
+        Assert.Equal(8, Node(Schemas.TabPages(2).Controls.OfType(Of TreeView)().First(), "Schéma Vikend").Nodes.Count)
     End Sub
 
     <Fact>
