@@ -394,7 +394,7 @@ Partial Public Class Win
                     CON.Open()
                     CMD = New SqlCommand("SELECT COUNT(*) FROM Pages WHERE (TV_ID=@TV_ID" + _
                         ") AND (SCH_ID <> @SCH_ID) AND (PageNum = " + PGnum.ToString + _
-                        ") AND (PageSubNum = " + PGsub.ToString + ")", CON)
+                        ")" + IIf(PGsub >= 0, " AND (PageSubNum = " + PGsub.ToString + ")", ""), CON)
                     CMD.Parameters.AddWithValue("@TV_ID", If(TV_ID, ""))
                     CMD.Parameters.AddWithValue("@SCH_ID", If(SCH_ID, ""))
                     N2 = CType(CMD.ExecuteScalar, Integer)
@@ -407,8 +407,8 @@ Partial Public Class Win
                 SQL += "; DELETE FROM Defs WHERE " + WhP
                 ' [Pole] rows are keyed by TV, page and subpage without a schedule, so they are
                 ' deleted only when no other schedule of this TV still holds the same page and
-                ' subpage (N2 = 0).
-                If N2 = 0 Then SQL += "; DELETE FROM [Pole] WHERE (TV_ID = @TV_ID) AND (PageNum = " + PGnum.ToString + ") AND (PageSubNum = " + PGsub.ToString + ")"
+                ' subpage (N2 = 0); a whole page (PGsub = -1, as in WhP) with all its subpages.
+                If N2 = 0 Then SQL += "; DELETE FROM [Pole] WHERE (TV_ID = @TV_ID) AND (PageNum = " + PGnum.ToString + ")" + IIf(PGsub >= 0, " AND (PageSubNum = " + PGsub.ToString + ")", "")
 
                 Try
                     CON = New SqlConnection(CONstr)
@@ -471,11 +471,11 @@ Partial Public Class Win
                     End If
                 Next
                 If TN Is TNs Then
+                    ' None after it: the last one, the nearest before it.
                     TN = TNs.Nodes(0)
                     For Each TNe As TreeNode In TNs.Nodes
                         If String.Compare(TN.Text, TNe.Text) < 0 Then
                             TN = TNe
-                            Exit For
                         End If
                     Next
                 End If
@@ -533,13 +533,14 @@ Partial Public Class Win
                     CON = New SqlConnection(CONstr)
 
                     CON.Open()
-                    ' BETWEEN is inclusive: 150 to 152 deletes pages 150, 151 and 152. The delete
-                    ' uses the current TV_ID and SCH_ID fields; RM_Schema only enables the button.
+                    ' BETWEEN is inclusive: 150 to 152 deletes pages 150, 151 and 152, with their Defs,
+                    ' in the current TV_ID and the schema chosen in RM_Schema.
                     CMD = New SqlCommand("DELETE FROM Pages WHERE (TV_ID = @TV_ID" + _
                         ") AND (SCH_ID = @SCH_ID" + _
-                        ") AND (PageNum BETWEEN " + F.ToString + " AND " + T.ToString + ")", CON)
+                        ") AND (PageNum BETWEEN " + F.ToString + " AND " + T.ToString + ")" + _
+                        "; DELETE FROM Defs WHERE (TV_ID = @TV_ID) AND (SCH_ID = @SCH_ID) AND (PageNum BETWEEN " + F.ToString + " AND " + T.ToString + ")", CON)
                     CMD.Parameters.AddWithValue("@TV_ID", If(TV_ID, ""))
-                    CMD.Parameters.AddWithValue("@SCH_ID", If(SCH_ID, ""))
+                    CMD.Parameters.AddWithValue("@SCH_ID", RM_Schema.Text)
                     CMD.ExecuteNonQuery()
                 Catch ex As Exception
                     SaveLog("", ex)

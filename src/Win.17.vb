@@ -76,9 +76,6 @@ Partial Public Class Win
                     CN.Close()
                 End Try
                 DV_Filter.EndUpdate()
-                ' DV_Predel becomes the number of nodes loaded, and this decides how the next
-                ' reload keys the checked nodes.
-                DV_Predel = I
 
                 Call DV_Reload()
 

@@ -534,7 +534,8 @@ Partial Class Win
             Dim I5 As Integer = 40 + VKN
             While I2 < VKP_H
                 For I1 = 0 To I4 - 1
-                    GVK(I5 + I1) = VKP_Proto(I3 + I1)
+                    ' The cells that a TXT shorter than VKP_W x VKP_H lacks stay spaces.
+                    If I3 + I1 < VKP_Proto.Length Then GVK(I5 + I1) = VKP_Proto(I3 + I1)
                 Next
                 ' The source row stride stays VKP_W even when clipped, so clipped columns are
                 ' skipped rather than wrapped onto the next row.

@@ -38,15 +38,18 @@ Partial Public Class Win
             '--------------------------------------------------
             ' Dialogy
             If Not SuperOP Then
+                ' The user's pages are selected before the others are removed: Mono leaves hidden,
+                ' and unloaded, a page that takes the place of a removed selected page.
+
+                ' Hlavní TabControl
+                MainTC.SelectedTab = TPM_VK
 
                 MainTC.TabPages.Remove(TPM_VP)
                 MainTC.TabPages.Remove(TPM_SCH)
                 MainTC.TabPages.Remove(TPM_RIG)
 
-                ' Hlavní TabControl
-                MainTC.SelectedTab = TPM_VK
-
                 ' ID Detail
+                If Not ID_Edit Then TCVK.SelectedTab = TP_DeVk
                 If Not ID_Edit Then TCVK.TabPages.Remove(TP_DeId)
 
                 ' Redaktori
@@ -74,8 +77,8 @@ Partial Public Class Win
             ST &= IIf(ST <> "", CRLF, "") & "dvojklik ... otevřít (pokud máte práva na změnu)"
             TT.SetToolTip(DeVkTV, ST)
 
-            TCVK.SelectedTab = TP_DeId
-            MainTC.SelectedTab = TPM_SCH
+            If TCVK.TabPages.Contains(TP_DeId) Then TCVK.SelectedTab = TP_DeId
+            If SuperOP Then MainTC.SelectedTab = TPM_SCH
 
             Me.ResumeLayout()
 

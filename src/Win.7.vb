@@ -343,6 +343,8 @@ Partial Public Class Win
         Else
 
             CODG_DeleteCancel = True
+            ' The row comes back, as it does for a user without the right.
+            Ident_Reload()
 
         End If
     End Sub

@@ -47,8 +47,12 @@ Public Class LinkTests
         Assert.Equal("Sport|200A|Reklama||", Links(W)(2))
         Assert.Equal(0, Sql("SELECT COUNT(*) FROM ImplicitniVazby WHERE TV_ID = 'Sport'"))
         Assert.True(File.Exists(Path.Combine(ControlDir, "fields_Sport.ctrl")))
-        ' A checked field narrows the list to it.
+        ' A checked field narrows the list to it, and stays checked when the tab is shown again.
         W.DV_Filter.Nodes(0).Checked = True
+        Assert.Equal({"Nova|100 |Pocasi||"}, Links(W))
+        W.TCVKR.SelectedTab = W.VKR_Preview
+        W.TCVKR.SelectedTab = W.VKR_IV
+        Assert.True(W.DV_Filter.Nodes(0).Checked)
         Assert.Equal({"Nova|100 |Pocasi||"}, Links(W))
     End Sub
 
@@ -100,6 +104,12 @@ Public Class LinkTests
         Assert.Equal({"", "x"}, {W.LB4.Text, W.LB0.Text})
         Assert.False(SchemaTests.Cells(Field(W, "VKP_IMG0"), 1, 0, 9).Contains(Color.Blue.ToArgb()))
         Assert.True(W.VKP_Timer.Enabled)
+        ' Made larger than its TXT: the cells it lacks show as spaces.
+        Sql("UPDATE Vklady SET Height = 5 WHERE PR_ID = 'Jaro'")
+        W.DeVkTV.SelectedNode = Node(W.DeVkTV, "Firma", "Leto")
+        W.DeVkTV.SelectedNode = Node(W.DeVkTV, "Firma", "Jaro")
+        Assert.True(SchemaTests.Cells(Field(W, "VKP_IMG0"), 2, 0, 9).Contains(Color.White.ToArgb()))
+        Assert.Equal({Color.Black.ToArgb()}, SchemaTests.Cells(Field(W, "VKP_IMG0"), 3, 0, 9))
     End Sub
 
     <Fact>

@@ -192,6 +192,9 @@ Public Class SchemaTests
         Assert.False(Cells(Flick, 2, 2, 6).Contains(Color.Yellow.ToArgb()))
         Assert.True(Cells(Flick, 2, 8, 8).Contains(Color.Yellow.ToArgb()))
         Assert.True(W.TTT.Enabled)
+        ' A page without its file shows blank.
+        SelectPage(W, "Magazín 1", "101")
+        Assert.Equal({Color.Black.ToArgb()}, Cells(Field(W, "OBR1"), 1, 0, 39))
     End Sub
 
     ''' <summary>The colours in the cells From–To of a row.</summary>
@@ -332,6 +335,18 @@ Public Class SchemaTests
     End Sub
 
     <Fact>
+    Public Sub DeletingAWholePageRemovesTheFieldsOfAllItsSubpagesAndSelectsTheNearestPage()
+        Dim W As Win = Open()
+        Sql("INSERT INTO Pages (TV_ID, SCH_ID, PageNum, PageSubNum) VALUES ('Nova', 'Den', 151, 1); INSERT INTO Pages (TV_ID, SCH_ID, PageNum, PageSubNum) VALUES ('Nova', 'Den', 152, 1);" &
+            "INSERT INTO Pages (TV_ID, SCH_ID, PageNum, PageSubNum) VALUES ('Nova', 'Den', 152, 2); INSERT INTO Pole VALUES ('Nova', 152, 1, 'Horni'); INSERT INTO Pole VALUES ('Nova', 152, 2, 'Dolni')")
+        SelectPage(W, "Magazín 1", "152")
+        Key(Tree(W), Keys.Delete)
+        Assert.Equal(0, Sql("SELECT COUNT(*) FROM Pages WHERE PageNum = 152"))
+        Assert.Equal(0, Sql("SELECT COUNT(*) FROM Pole WHERE PageNum = 152"))
+        Assert.Equal("151", Tree(W).SelectedNode.Text)
+    End Sub
+
+    <Fact>
     Public Sub PageRangeIsDeletedFromTheSchemaAfterTheQuestion()
         Dim W As Win = Open()
         SelectPage(W, "Magazín 1", "101")
@@ -346,8 +361,13 @@ Public Class SchemaTests
         Answer("No")
         W.RM_Button.PerformClick()
         Assert.Equal(5, Sql("SELECT COUNT(*) FROM Pages"))
+        ' In the schema chosen, not the one of the tree, with the pages' definitions.
+        Sql("INSERT INTO Defs (TV_ID, SCH_ID, PageNum, PageSubNum, FI_ID) VALUES ('Nova', 'Noc', 100, 1, 'Reklama')")
+        W.RM_Schema.SelectedItem = "Noc"
+        W.RM_To.Text = "100"
         Answer("Yes")
         W.RM_Button.PerformClick()
-        Assert.Equal({"Den|300", "Noc|100"}, Rows("SELECT SCH_ID, PageNum FROM Pages ORDER BY SCH_ID"))
+        Assert.Equal({"Den|100", "Den|100", "Den|101", "Den|300"}, Rows("SELECT SCH_ID, PageNum FROM Pages ORDER BY PageNum"))
+        Assert.Equal({"Den"}, Rows("SELECT SCH_ID FROM Defs"))
     End Sub
 End Class

@@ -78,13 +78,17 @@ Public Class StartTests
     <Fact>
     Public Sub MainWindowTabsFollowTheUsersRights()
         Reset()
-        Sql("INSERT INTO Channels VALUES ('Nova', 1); INSERT INTO Channels VALUES ('Sport', 1); INSERT INTO Channels VALUES ('Radio', 0)")
+        Sql("INSERT INTO Channels VALUES ('Nova', 1); INSERT INTO Channels VALUES ('Sport', 1); INSERT INTO Channels VALUES ('Radio', 0);" &
+            "INSERT INTO [Identity] VALUES ('Firma', ''); INSERT INTO Vklady (CO_ID, PR_ID) VALUES ('Firma', 'Jaro')")
         Dim Admin As Win = Login()
         Assert.Equal({"TPM_VP", "TPM_SCH", "TPM_VK", "TPM_RIG"}, Admin.MainTC.TabPages.Cast(Of TabPage).Select(Function(P) P.Name))
         Assert.Equal({"Nova", "Sport"}, Admin.TCVP.TabPages.Cast(Of TabPage).Select(Function(P) P.Text))
         Dim Editor As Win = Login(SuperOP:=False, FI_Edit:=True)
         Assert.Equal({"TPM_VK"}, Editor.MainTC.TabPages.Cast(Of TabPage).Select(Function(P) P.Name))
         Assert.Equal({"TP_DeVk"}, Editor.TCVK.TabPages.Cast(Of TabPage).Select(Function(P) P.Name))
+        ' The user's first tab shows, loaded.
+        Assert.True(Editor.TPM_VK.Visible And Editor.TP_DeVk.Visible)
+        Assert.Equal({"Firma"}, Editor.DeVkTV.Nodes.Cast(Of TreeNode).Select(Function(N) N.Text))
         Assert.Contains(Editor.VKR_Define, Editor.TCVKR.TabPages.Cast(Of TabPage))
         Assert.DoesNotContain(Editor.VKR_IV, Editor.TCVKR.TabPages.Cast(Of TabPage))
     End Sub

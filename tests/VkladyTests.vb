@@ -49,6 +49,7 @@ Public Class VkladyTests
         Answer("No")
         Identities(W).Cast(Of DataRowView).First(Function(R) CStr(R("Název firmy")) = "Druha").Delete()
         Assert.Equal(2, Sql("SELECT COUNT(*) FROM [Identity]"))
+        Assert.Equal(2, Identities(W).Count)
         Answer("Yes")
         Identities(W).Cast(Of DataRowView).First(Function(R) CStr(R("Název firmy")) = "Firma").Delete()
         Assert.Equal({"Druha"}, Rows("SELECT CO_ID FROM [Identity]"))
