@@ -410,12 +410,13 @@ Partial Public Class Win
         Dim Conn As SqlConnection
         Dim Comm As SqlCommand
         Dim I As Integer
+        ' A row without its IID (0) is new. Column order as in PLAN_Col.
+        Dim IsNew As Boolean = (e.Row.Item(12) = 0)
         Try
             TraceStep("RowChanged")
             Conn = New SqlConnection(CONstr)
             Conn.Open()
-            ' A row without its IID (0) is new. Column order as in PLAN_Col.
-            If e.Row.Item(12) = 0 Then
+            If IsNew Then
                 Comm = New SqlCommand("INSERT INTO [Plan] (TV_ID, SCH_ID, DateFrom, DateTo, TimeFrom, TimeTo, Mo, Tu, We, Th, Fr, Sa, Su) VALUES " & _
                     "(@TV, @SCH, @DF, @DT, @TF, @TT, @D5, @D6, @D7, @D8, @D9, @D10, @D11); SELECT SCOPE_IDENTITY()", Conn)
             Else
@@ -432,7 +433,7 @@ Partial Public Class Win
             For I = 5 To 11
                 Comm.Parameters.AddWithValue("@D" & I, e.Row.Item(I) = CZbool.Ano)
             Next
-            If e.Row.Item(12) = 0 Then
+            If IsNew Then
                 ' The new row holds its IID; the flag keeps this change from being written again.
                 PL_InitDone = False
                 e.Row.Item(12) = Comm.ExecuteScalar()
