@@ -192,6 +192,7 @@ Partial Public Class Win
 
         VKRPe_FI.BeginUpdate()
         VKRPe_FI.Nodes.Clear()
+        VKRPe_List.Items.Clear()
 
         Dim N1, N2 As TreeNode
         Dim PageNum As Integer = 0

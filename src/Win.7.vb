@@ -251,7 +251,7 @@ Partial Public Class Win
                 ' On a read failure the function returns Nothing, and the handlers stay detached.
                 Exit Function
             Finally
-                DR.Close()
+                If Not DR Is Nothing Then DR.Close()
                 MySQLco.Close()
             End Try
             IdentTab.EndInit()

@@ -276,7 +276,10 @@ Partial Public Class Win
                 '
                 Dim DVpf As New PrototypeForm(DeVkCO, PredefSizes)
                 DVpf.ShowDialog()
-                If DVpf.OK = False Then Exit Select
+                If DVpf.OK = False Then
+                    DVpf.Dispose()
+                    Exit Select
+                End If
                 Dim pr_id As String = DVpf.DVR_Name.Text
                 Dim DVtxt As Integer = CInt(Val(DVpf.DVR_W.Text) * Val(DVpf.DVR_H.Text))
                 Dim DVtxta As String = ""
@@ -303,6 +306,7 @@ Partial Public Class Win
                     Exit Select
                 Finally
                     cn.Close()
+                    DVpf.Dispose()
                 End Try
                 Call DeVk_Reload(DeVkCO, pr_id)
                 KatListACT()

@@ -16,6 +16,8 @@ Public Module Harness
     Private ReadOnly Answers As New Queue(Of Action(Of Form))
     Private ReadOnly Stubs As New List(Of Process)
     Private Started As Boolean
+    Private Data As String
+    Private SqlServer As Process
 
     Private Function FindRoot() As String
         Dim D As String = Path.GetDirectoryName(New Uri(GetType(Harness).Assembly.CodeBase).LocalPath)
@@ -25,20 +27,25 @@ Public Module Harness
         Return D
     End Function
 
-    ''' <summary>Starts the stand-ins and the dialog watcher once, then empties the data. The test runs in
+    ''' <summary>Starts the stand-ins and the dialog watcher once (the SQL Server one again after StopSqlServer), then empties the data. The test runs in
     ''' the Czech culture of the program's users, as start.sh starts it (LANG=cs_CZ.UTF-8).</summary>
     Public Sub Reset()
         Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("cs-CZ")
         Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
         If Not Started Then
             Started = True
+            ' The test host is ended without ProcessExit, so stand-ins of an earlier run may still hold the ports.
+            Process.Start("pkill", "-f ""Stubs.dll (tds 14330|smtp 25 .*garvato-mail)""").WaitForExit()
             If Directory.Exists(MailDir) Then Array.ForEach(Directory.GetFiles(MailDir), AddressOf File.Delete)
-            Dim Data As String = Path.GetTempFileName()
+            Data = Path.GetTempFileName()
             File.Delete(Data)
-            StartStub("tds 14330 """ & Data & """ """ & Path.Combine(Root, "src", "TTX_Pool.sql") & """", 14330)
             StartStub("smtp 25 """ & MailDir & """", 25)
-            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Stubs.ForEach(Sub(P) P.Kill())
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Stubs.ForEach(Sub(P) If Not P.HasExited Then P.Kill())
             Watching()
+        End If
+        If SqlServer Is Nothing OrElse SqlServer.HasExited Then
+            SqlServer = StartStub("tds 14330 """ & Data & """ """ & Path.Combine(Root, "src", "TTX_Pool.sql") & """", 14330)
+            SqlConnection.ClearAllPools()
         End If
         Sql("DELETE FROM Vazby; DELETE FROM VkladyRights; DELETE FROM Defs; DELETE FROM Vklady; DELETE FROM [Identity]; DELETE FROM Pole;" &
             "DELETE FROM Pages; DELETE FROM [Plan]; DELETE FROM [Schema]; DELETE FROM Channels; DELETE FROM Users")
@@ -48,6 +55,12 @@ Public Module Harness
             Answers.Clear()
             Messages.Clear()
         End SyncLock
+    End Sub
+
+    ''' <summary>Stops the SQL Server stand-in, as a server gone after login; the next Reset starts it again.</summary>
+    Public Sub StopSqlServer()
+        SqlServer.Kill()
+        SqlServer.WaitForExit()
     End Sub
 
     ''' <summary>Starts a stand-in of stubs/ and waits until it listens on Port.</summary>

@@ -84,6 +84,9 @@ Public Class LinkTests
         Dim Listed As String() = W.VKRPe_List.Items.Cast(Of ListViewItem).Select(Function(I) String.Join("|", I.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(S) S.Text))).ToArray()
         Assert.Equal({"1.1.2008 0:00|1.2.2008 0:00|Firma|Jaro|Ano|Ano|Ne|Ano|Ano|Ano|Ano|0|1440",
                       "1.3.2007 0:00|1.6.2007 0:00|Firma|Leto|Ano|Ano|Ano|Ano|Ano|Ano|Ano|480|720"}, Listed)
+        ' Another channel shows no links until one of its fields is picked.
+        W.VKRPe_TV.SelectedItem = "Sport"
+        Assert.Empty(W.VKRPe_List.Items)
     End Sub
 
     <Fact>
@@ -149,5 +152,13 @@ Public Class LinkTests
         Assert.Contains("To: <support@mail.example>", Mail)
         Assert.Contains("SqlException", Mail)
         Assert.Contains("Checkpoint: ListSQL_Column (1)", Mail)
+        ' With the server gone, the identities' tab reports by mail and the program goes on.
+        StopSqlServer()
+        Before = Directory.GetFiles(MailDir).Length
+        W.TCVK.SelectedTab = W.TP_DeId
+        WaitFor(Function() Directory.GetFiles(MailDir).Length > Before)
+        Mail = File.ReadAllText(Directory.GetFiles(MailDir).OrderBy(Function(F) F).Last())
+        Assert.Contains("CreateIdentData", Mail)
+        Assert.False(W.IsDisposed)
     End Sub
 End Class

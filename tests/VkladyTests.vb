@@ -114,8 +114,14 @@ Public Class VkladyTests
         Dim W As Win = Open()
         W.TCVK.SelectedTab = W.TP_DeVk
         W.DeVkTV.SelectedNode = Node(W.DeVkTV, "Firma")
-        Answer(Prototype("Podzim", "3", "2"))
+        Dim Dialog As Form = Nothing
+        Answer(Sub(F)
+                   Dialog = F
+                   Prototype("Podzim", "3", "2")(F)
+               End Sub)
         Key(W.DeVkTV, Keys.Insert)
+        ' The dialog is disposed when done with, not later by Mono's finalizer, where it throws.
+        Assert.True(Dialog.IsDisposed)
         Assert.Equal({"3|2|Reklama|202020202020"}, Rows("SELECT Width, Height, Kategorie, TXT FROM Vklady WHERE PR_ID = 'Podzim'"))
         Assert.Equal({"admin|Firma|Podzim|True"}, Rows("SELECT UserName, CO_ID, PR_ID, Owner FROM VkladyRights"))
         Assert.Equal("Podzim", W.DeVkTV.SelectedNode.Text)
@@ -127,8 +133,10 @@ Public Class VkladyTests
         W.TCVK.SelectedTab = W.TP_DeVk
         W.DeVkTV.SelectedNode = Node(W.DeVkTV, "Firma")
         Dim Enabled As New List(Of Boolean)
+        Dim Dialog As Form = Nothing
         Answer(Sub(F)
                    Dim P As PrototypeForm = F
+                   Dialog = F
                    For Each Size As String() In {New String() {"0", "2"}, New String() {"40", "24"}, New String() {"4x", "2"}, New String() {"40", "23"}}
                        P.DVR_Name.Text = "X" : P.DVR_W.Text = Size(0) : P.DVR_H.Text = Size(1)
                        Enabled.Add(P.DVR_But.Enabled)
@@ -144,6 +152,7 @@ Public Class VkladyTests
         Assert.Equal({False, False, False, True}, Enabled)
         Assert.Equal({"Pro název vkladu nelze použít znaky /\:*?""'<>|", "Vklad tohoto názvu již existuje"}, Messages)
         Assert.Equal(3, Sql("SELECT COUNT(*) FROM Vklady"))
+        Assert.True(Dialog.IsDisposed)
     End Sub
 
     <Fact>
