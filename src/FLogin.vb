@@ -82,7 +82,8 @@ Public Class FLogin
             End Try
 
         Catch ex As Exception
-            MM.SaveLog("", ex)
+            ' Not answered: neither wrong nor right (Case Else of ButLOG_Click).
+            MM.SaveLog("", ex) : i = -1
         Finally
             CON.Close()
         End Try
@@ -178,9 +179,11 @@ Public Class FLogin
                     System.IO.File.Delete(BaseDir + "updater.exe")
                     Exit While
                 Catch ex As Exception
+                    ' Locked or read-only: it stays, and a download overwrites it.
+                    Exit While
                 End Try
             End While
-            Select Case V.CompareTo("4.00.26")
+            Select Case New Version(V.Trim).CompareTo(New Version("4.00.26"))
                 Case 0 : If Not StartUp Then MsgBox("Nenalezena žádná novější verze tohoto programu.", _
                                                     MsgBoxStyle.Information, "Aktualizace")
                 Case Is > 0
@@ -195,6 +198,8 @@ Public Class FLogin
                                 F = New FileStream(BaseDir + "updater.exe", FileMode.Create)
                                 Exit While
                             Catch ex As Exception
+                                ' The folder is not writable or the file is locked: the update fails.
+                                Throw
                             End Try
                         End While
                         FF = New Byte(1023) {}
@@ -213,6 +218,8 @@ Public Class FLogin
                     End If
             End Select
         Catch ex As Exception
+            If Not F Is Nothing Then F.Close()
+            If Not RP Is Nothing Then RP.Close()
             MsgBox("Nepodařilo se připojit k serveru www.update-host.example", MsgBoxStyle.Critical, "Aktualizace")
         End Try
     End Function

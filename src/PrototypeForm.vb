@@ -42,6 +42,7 @@ Public Class PrototypeForm
         If NewAsset <> DVR_Name.Text Then
             MsgBox("Pro název vkladu nelze použít znaky /\:*?""'<>|", MsgBoxStyle.Information, S_TIT)
             OK = False
+            BAK = False
             Return
         End If
         If NewAsset.Length > 50 Then NewAsset = NewAsset.Substring(0, 50)
@@ -74,6 +75,8 @@ Public Class PrototypeForm
             BAK = False
             Me.Close()
         End If
+        ' A refused name leaves the dialog open; Cancel or a close is not blocked.
+        BAK = False
     End Sub
 
 #Region " Load event "
@@ -144,17 +147,17 @@ Public Class PrototypeForm
         Dim Q0 As Boolean = True, Q1 As Boolean = True, Q2 As Boolean = True
         If DVR_Name.Text.Length = 0 Then Q0 = False
         Dim I As Integer, J As Char
-        Dim W As Integer, H As Integer
+        Dim W As Double, H As Double
         For Each J In DVR_W.Text
             If Allowed.IndexOf(J) < 0 Then Q1 = False : Exit For
         Next
-        I = Val(DVR_W.Text)
-        If I < 1 Or I > 40 Then Q1 = False
+        W = Val(DVR_W.Text)
+        If W < 1 Or W > 40 Then Q1 = False
         For Each J In DVR_H.Text
             If Allowed.IndexOf(J) < 0 Then Q2 = False : Exit For
         Next
-        I = Val(DVR_H.Text)
-        If I < 1 Or I > 23 Then Q2 = False
+        H = Val(DVR_H.Text)
+        If H < 1 Or H > 23 Then Q2 = False
         If Q0 Then DVR_Name.BackColor = Color.White Else DVR_Name.BackColor = Color.Salmon
         If Q1 Then DVR_W.BackColor = Color.White Else DVR_W.BackColor = Color.Salmon
         If Q2 Then DVR_H.BackColor = Color.White Else DVR_H.BackColor = Color.Salmon

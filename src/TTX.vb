@@ -144,8 +144,8 @@ Module TTX
         For i = 1 To Len(val)
             chr = Mid(val, i, 1)
             chV = AscW(chr)
-            ' Only the low byte of each character is kept, so characters above 255 wrap.
-            TTX(Ptr + i) = AscW(Mid(val, i, 1)) Mod 256
+            ' The character's Windows-1250 byte, the code page that TTXtabset maps.
+            TTX(Ptr + i) = System.Text.Encoding.GetEncoding(1250).GetBytes(chr)(0)
         Next
 
     End Sub
@@ -338,8 +338,12 @@ Module TTX
     Public Function TransTTXstr(ByVal TTXtext As String) As String
         Dim TTX() As Byte
         If Len(TTXtext) > 0 Then
+            ' The text as Windows-1250 bytes, translated, and back.
+            TTX = System.Text.Encoding.GetEncoding(1250).GetBytes(TTXtext)
             TransTTX(TTX)
+            Return System.Text.Encoding.GetEncoding(1250).GetString(TTX)
         End If
+        Return TTXtext
     End Function
     ''' <summary>
     ''' Checks only that the file exists and is exactly 1024 bytes; the checksum is not checked.
@@ -403,7 +407,7 @@ Module TTX
     Sub WriteTTXpage(ByVal TTX() As Byte, ByVal Path As String)
         Dim myWriter As BinaryWriter, myFile As FileStream
 
-        myFile = New FileStream(Path, FileMode.OpenOrCreate, FileAccess.Write) '2
+        myFile = New FileStream(Path, FileMode.Create, FileAccess.Write) '2
         myWriter = New BinaryWriter(myFile)  '4
         myWriter.Write(TTX)  '5
         myWriter.Close()

@@ -269,10 +269,10 @@ Partial Public Class Win : Inherits System.Windows.Forms.Form
 
             Try
                 With New System.IO.FileStream(PagName, IO.FileMode.Open, IO.FileAccess.Read, FileShare.Read)
-                    ' Only files of exactly 1024 bytes are read. Otherwise Exit Try skips the read
-                    ' and the image is rendered from the zero-filled buffer.
-                    If .Length <> 1024 Then Exit Try
-                    If .Read(MemBuf, 0, 1024) <> 1024 Then Exit Try
+                    ' Only files of exactly 1024 bytes are read. Otherwise the file is closed, Exit
+                    ' Try skips the read and the image is rendered from the zero-filled buffer.
+                    If .Length <> 1024 Then .Close() : Exit Try
+                    If .Read(MemBuf, 0, 1024) <> 1024 Then .Close() : Exit Try
                     .Close()
                 End With
             Catch e As Exception

@@ -65,6 +65,9 @@ Partial Public Class Win
                         URVkRi_LockedInfo.Text = Format(SQLRdr("LockedTo"), "d.M.yyyy HH:mm:ss")
                     End If
                 End If
+            Else
+                ' No such user (any more): nothing is shown as editable.
+                Exit Sub
             End If
         Catch ex As Exception
             SaveLog("", ex)
@@ -373,8 +376,6 @@ Partial Public Class Win
 
     Private Sub URVkRi_IDLock_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles URVkRi_IDLock.Click
         If URVkRi_InitDone Then
-            URVkRi_IDUnlock.Enabled = False
-
             Dim LockDate As String
             ' The default text is the current time in the same day.month.year order the prompt
             ' describes.
@@ -392,6 +393,8 @@ Partial Public Class Win
                 MsgBox("Neplatný formát data a času.", MsgBoxStyle.OKOnly Or MsgBoxStyle.Exclamation, S_TIT)
                 Exit Sub
             End Try
+            ' Only now: a lock cancelled or mistyped leaves the unlock button as it was.
+            URVkRi_IDUnlock.Enabled = False
 
             Dim SQLC As SqlConnection
             Try

@@ -58,6 +58,7 @@ Partial Public Class Win
                 Finally
                     Co.Close()
                 End Try
+                If E2 Then MsgBox("Došlo k chybě", 48, S_TIT)
                 URVkRi_Start()
             Case Keys.Enter
                 If URVkRi_Users.SelectedItems.Count <> 1 Then Exit Sub
@@ -397,10 +398,13 @@ Partial Public Class Win
                             Exit Sub
                         End If
                     Catch ex As Exception
+                        ' Coordinates not read: not offered for editing.
+                        SaveLog("", ex) : FIELD_EditEnable(True, False) : Exit Sub
                     Finally
                         Rd.Close()
                     End Try
                 Catch ex As Exception
+                    SaveLog("", ex) : FIELD_EditEnable(True, False) : Exit Sub
                 Finally
                     Co.Close()
                 End Try

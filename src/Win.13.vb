@@ -64,6 +64,9 @@ Partial Public Class Win
                     If Val <> "" Then
                         sqlcomand = New SqlCommand("UPDATE " & Tab & " SET " & Col & "=@Val WHERE (TV_ID = @TV_ID)" & " AND (PageNum = " & PGnum.ToString() & ")" & " AND (PageSubNum = " & PGsub.ToString & ") AND (FI_ID = @FI_ID)" & IIf(Schema, " AND (SCH_ID = @SCH_ID)", ""), SqlConn)
                         sqlcomand.Parameters.AddWithValue("@Val", Val)
+                    Else
+                        ' Nothing to write.
+                        Exit Sub
                     End If
                 End If
                 sqlcomand.Parameters.AddWithValue("@TV_ID", If(TV_ID, ""))
@@ -326,7 +329,8 @@ Partial Public Class Win
             Else
                 Stxt = Stxt.Substring(0, I - 1) & Stxt.Substring(I, Stxt.Length - I)
             End If
-            I = CShort(I - 1)
+            ' With the caret at 0 it stays there.
+            If I > 0 Then I = CShort(I - 1)
             WasErr = True
         End While
         OBJ.Text = Stxt
@@ -367,7 +371,8 @@ Partial Public Class Win
             Else
                 Stxt = Stxt.Substring(0, I - 1) & Stxt.Substring(I, Stxt.Length - I)
             End If
-            I = CShort(I - 1)
+            ' With the caret at 0 it stays there.
+            If I > 0 Then I = CShort(I - 1)
             WasErr = True
         End While
         OBJ.Text = Stxt

@@ -56,36 +56,36 @@ Partial Public Class Win
                     CMD.Parameters.AddWithValue("@Name", PR_name.Text)
                 End If
                 If PRchg(15) Then
-                    ' Only pages 100 to 898 are stored; anything else, including empty text,
+                    ' Only pages 100 to 899 are stored; anything else, including empty text,
                     ' stores 0.
-                    If Val(iREF.Text) > 99 And Val(iREF.Text) < 899 Then sSQL &= DD("ILink=" + Str(Val(iREF.Text)), False) Else sSQL &= DD("ILink=0", False)
+                    If Val(iREF.Text) > 99 And Val(iREF.Text) < 900 Then sSQL &= DD("ILink=" + Str(Val(iREF.Text)), False) Else sSQL &= DD("ILink=0", False)
                 End If
                 If PRchg(16) Then
-                    If Val(sREF.Text) > 99 And Val(sREF.Text) < 899 Then sSQL &= DD("SLink=" + Str(Val(sREF.Text)), False) Else sSQL &= DD("SLink=0", False)
+                    If Val(sREF.Text) > 99 And Val(sREF.Text) < 900 Then sSQL &= DD("SLink=" + Str(Val(sREF.Text)), False) Else sSQL &= DD("SLink=0", False)
                 End If
                 If PRchg(9) Then
-                    If Val(rREF.Text) > 99 And Val(rREF.Text) < 899 Then sSQL &= DD("RLink=" + Str(Val(rREF.Text)), False) Else sSQL &= DD("RLink=0", False)
+                    If Val(rREF.Text) > 99 And Val(rREF.Text) < 900 Then sSQL &= DD("RLink=" + Str(Val(rREF.Text)), False) Else sSQL &= DD("RLink=0", False)
                 End If
                 If PRchg(1) Then
                     sSQL &= DD("RLinkText=@RLinkText", False)
                     CMD.Parameters.AddWithValue("@RLinkText", rTXT.Text)
                 End If
                 If PRchg(10) Then
-                    If Val(gREF.Text) > 99 And Val(gREF.Text) < 899 Then sSQL &= DD("GLink=" + Str(Val(gREF.Text)), False) Else sSQL &= DD("GLink=0", False)
+                    If Val(gREF.Text) > 99 And Val(gREF.Text) < 900 Then sSQL &= DD("GLink=" + Str(Val(gREF.Text)), False) Else sSQL &= DD("GLink=0", False)
                 End If
                 If PRchg(2) Then
                     sSQL &= DD("GLinkText=@GLinkText", False)
                     CMD.Parameters.AddWithValue("@GLinkText", gTXT.Text)
                 End If
                 If PRchg(11) Then
-                    If Val(yREF.Text) > 99 And Val(yREF.Text) < 899 Then sSQL &= DD("YLink=" + Str(Val(yREF.Text)), False) Else sSQL &= DD("YLink=0", False)
+                    If Val(yREF.Text) > 99 And Val(yREF.Text) < 900 Then sSQL &= DD("YLink=" + Str(Val(yREF.Text)), False) Else sSQL &= DD("YLink=0", False)
                 End If
                 If PRchg(3) Then
                     sSQL &= DD("YLinkText=@YLinkText", False)
                     CMD.Parameters.AddWithValue("@YLinkText", yTXT.Text)
                 End If
                 If PRchg(12) Then
-                    If Val(bREF.Text) > 99 And Val(bREF.Text) < 899 Then sSQL &= DD("BLink=" + Str(Val(bREF.Text)), False) Else sSQL &= DD("BLink=0", False)
+                    If Val(bREF.Text) > 99 And Val(bREF.Text) < 900 Then sSQL &= DD("BLink=" + Str(Val(bREF.Text)), False) Else sSQL &= DD("BLink=0", False)
                 End If
                 If PRchg(4) Then
                     sSQL &= DD("BLinkText=@BLinkText", False)

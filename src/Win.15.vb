@@ -385,12 +385,12 @@ Partial Public Class Win
                         End If
                     End While
                 Catch ex As Exception
-                    SaveLog("", ex) : RD.Close() : Exit Sub
+                    SaveLog("", ex) : RD.Close() : DV_Vazby.EndUpdate() : Exit Sub
                 Finally
                     RD.Close()
                 End Try
             Catch ex As Exception
-                SaveLog("", ex) : Exit Sub
+                SaveLog("", ex) : DV_Vazby.EndUpdate() : Exit Sub
             Finally
                 CON.Close()
             End Try

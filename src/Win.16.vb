@@ -399,7 +399,8 @@ Partial Public Class Win
                     CMD.Parameters.AddWithValue("@SCH_ID", If(SCH_ID, ""))
                     N2 = CType(CMD.ExecuteScalar, Integer)
                 Catch ex As Exception
-                    SaveLog("", ex)
+                    ' Without the count it is not known whether [Pole] is still used: nothing is deleted.
+                    SaveLog("", ex) : Exit Sub
                 Finally
                     CON.Close()
                 End Try
@@ -420,7 +421,8 @@ Partial Public Class Win
                     CMD.Parameters.AddWithValue("@TV_ID", If(TV_ID, ""))
                     CMD.ExecuteNonQuery()
                 Catch ex As Exception
-                    SaveLog("", ex)
+                    ' Nothing deleted: the later subpages keep their numbers.
+                    SaveLog("", ex) : Exit Sub
                 Finally
                     CON.Close()
                 End Try

@@ -29,9 +29,9 @@ Partial Public Class Win
                 For I = 0 To DV_Filter.Nodes.Count - 1
                     If DV_Filter.Nodes(I).Checked Then
                         ' Checked nodes before DV_Predel get a key with no prefix, and later ones
-                        ' get a leading "|". Only "|" keys are matched when the list is rebuilt,
-                        ' so only the checks from DV_Predel onwards carry over. SortedList.Add
-                        ' throws on a duplicate key.
+                        ' get a leading "|". Only "|" keys are matched when the list is rebuilt;
+                        ' DV_Predel stays 0, so every check carries over. SortedList.Add throws on
+                        ' a duplicate key.
                         oldFIs.Add(IIf(I < DV_Predel, "", "|") & DV_Filter.Nodes(I).Text, Nothing)
                     End If
                 Next
@@ -235,13 +235,11 @@ Partial Public Class Win
                     L(I) = ""
                 Next
 
-                ' Parse gives today's date at the first slot time, and the day, month and year
-                ' shifts move it onto PV_TMf's date. For example, slot 6:00 with PV_TMf on the
-                ' 15th gives 6:00 on the 15th.
+                ' Parse gives today's date at the first slot time, and its time of day is put on
+                ' PV_TMf's date. For example, slot 6:00 with PV_TMf on the 15th gives 6:00 on the
+                ' 15th.
                 BaseD = DateTime.Parse(PV_Times.Items(0))
-                D1 = BaseD.AddDays(-BaseD.Day + PV_TMf.Value.Day). _
-                     AddMonths(-BaseD.Month + PV_TMf.Value.Month). _
-                     AddYears(-BaseD.Year + PV_TMf.Value.Year)
+                D1 = PV_TMf.Value.Date.Add(BaseD.TimeOfDay)
                 D2 = D1
 
 
@@ -325,7 +323,7 @@ Partial Public Class Win
                                         CL.SubItems(I + 1).BackColor = Color.LightCyan
                                     End If
                                     If D2.CompareTo(F.D2) > 0 Then D2 = F.D2
-                                ElseIf D2.CompareTo(F.D1) < 0 And D2.CompareTo(F.D2) > 0 Then
+                                ElseIf D1.CompareTo(F.D1) < 0 And D2.CompareTo(F.D1) > 0 Then
                                     D2 = F.D1
                                 End If
                             End If
@@ -513,9 +511,9 @@ Partial Public Class Win
             Me.Defs = New SortedList
             Do While D1.CompareTo(MaxD) < 0
                 I = 0
-                ' D2 restarts at PV_TMt on every pass. D1 moves to whatever D2 holds after the
-                ' search, so the loop advances only through that value.
-                D2 = PV_TMt.Value
+                ' D2 restarts at MaxD on every pass, and the search sets it to a boundary after D1.
+                ' D1 moves to whatever D2 holds after the search, so the loop advances.
+                D2 = MaxD
                 Do While VAZ.Contains(I)
                     If FI_PresentDef(VAZ, I, D1, D2) Then
                         Exit Do
@@ -547,6 +545,9 @@ Partial Public Class Win
                             End If
                         End If
                     End With
+                Else
+                    ' No plan covers D1: on to the next boundary of any plan, or at most to midnight.
+                    D2 = FI_FindNextDef(VAZ, D1, DateMIN(D2, D1.Date.AddDays(1)))
                 End If
 
                 D1 = D2
@@ -635,7 +636,7 @@ Partial Public Class Win
 
             ' The map starts at the first slot time on PV_TMf's date, like the PV_Main pass, so
             ' entry boundaries line up with the rows.
-            D1 = D1.AddHours(-D1.Hour + PB.Hour).AddMinutes(-D1.Minute + PB.Minute)
+            D1 = D1.Date.AddHours(PB.Hour).AddMinutes(PB.Minute)
 
             D2 = D1
 

@@ -62,7 +62,7 @@ Partial Class Win
                 D2b = D1.AddDays(1)
                 TwoRanges = True
             Else
-                I2 = FI_FindNextDef(Defs, I1)
+                I2 = FI_FindNextDef(Defs, I1, I2)
                 Return False
             End If
         End If
@@ -113,7 +113,7 @@ Partial Class Win
                 D2b = D1.AddDays(1)
                 TwoRanges = True
             Else
-                I2 = FI_FindNextField(Fields, I1)
+                I2 = FI_FindNextField(Fields, I1, I2)
                 Return False
             End If
         End If
@@ -348,12 +348,12 @@ Partial Class Win
                     Src.ID = Rdr.Item("id")
                 End If
             Catch ex As Exception
-                SaveLog("", ex)
+                SaveLog("", ex) : Exit Sub
             Finally
-                Rdr.Close()
+                If Not Rdr Is Nothing Then Rdr.Close()
             End Try
         Catch ex As Exception
-            SaveLog("", ex)
+            SaveLog("", ex) : Exit Sub
         Finally
             conn.Close()
         End Try

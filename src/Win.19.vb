@@ -95,12 +95,12 @@ Partial Public Class Win
                 VKP_H = R("Height")
                 S = R("TXT")
             Catch ex As Exception
-                SaveLog("", ex)
+                SaveLog("", ex) : Return
             Finally
-                R.Close()
+                If Not R Is Nothing Then R.Close()
             End Try
         Catch ex As Exception
-            SaveLog("", ex)
+            SaveLog("", ex) : Return
         Finally
             Sql.Close()
         End Try
@@ -203,7 +203,7 @@ Partial Public Class Win
             Try
                 Sql = New SqlConnection(CONstr)
                 Sql.Open()
-                Q = New SqlCommand("SELECT PageNum, PageSubNum, FI_ID FROM [Pole] WHERE (TV_ID = @TV_ID)", Sql)
+                Q = New SqlCommand("SELECT PageNum, PageSubNum, FI_ID FROM [Pole] WHERE (TV_ID = @TV_ID) ORDER BY PageNum, PageSubNum, FI_ID", Sql)
                 Q.Parameters.AddWithValue("@TV_ID", CStr(VKRPe_TV.SelectedItem))
                 R = Q.ExecuteReader()
                 Try

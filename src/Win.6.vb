@@ -84,9 +84,8 @@ Partial Public Class Win
 
             Me.TV_Reload()
             ' PLAN_Start needs a selected plan tab whose first control is a DataGrid. With no TTX
-            ' channel there is none, and the Catch ends Win_Load before the identity table and
-            ' later setup run.
-            Call PLAN_Start(TCVP.SelectedTab, CType(TCVP.SelectedTab.Controls(0), DataGrid), TCVP.SelectedTab.Text)
+            ' channel there is none, and no plan is loaded.
+            If Not TCVP.SelectedTab Is Nothing Then Call PLAN_Start(TCVP.SelectedTab, CType(TCVP.SelectedTab.Controls(0), DataGrid), TCVP.SelectedTab.Text)
             Call Right_Move()
 
             '-------------------------------------------

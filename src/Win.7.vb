@@ -117,7 +117,7 @@ Partial Public Class Win
             vrcA.EndUpdate()
 
 
-        Catch myex As Exception : SaveLog("PGtree_Reload1", myex) : End Try
+        Catch myex As Exception : vrcA.EndUpdate() : SaveLog("PGtree_Reload1", myex) : End Try
     End Sub
     Private Sub PGtree_Reload2( _
     ByVal X As TreeNode, ByVal PGnum As Integer)
@@ -186,7 +186,7 @@ Partial Public Class Win
             vrcA.EndUpdate()
 
 
-        Catch myex As Exception : SaveLog("PGtree_Reload2", myex) : End Try
+        Catch myex As Exception : vrcA.EndUpdate() : SaveLog("PGtree_Reload2", myex) : End Try
     End Sub
     Private Sub PGtree_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim vrcA As TreeView = CType(sender, TreeView)
@@ -280,7 +280,7 @@ Partial Public Class Win
 
         ' Identity names never keep the characters \ / : * ? " < > |, so "A/B:C" is stored as
         ' "ABC".
-        e.ProposedValue = CType(e.ProposedValue, String).Replace("\", "").Replace("/", "").Replace(":", "").Replace("*", "").Replace("?", "").Replace("""", "").Replace("<", "").Replace(">", "").Replace("|", "")
+        If Not IsDBNull(e.ProposedValue) Then e.ProposedValue = CType(e.ProposedValue, String).Replace("\", "").Replace("/", "").Replace(":", "").Replace("*", "").Replace("?", "").Replace("""", "").Replace("<", "").Replace(">", "").Replace("|", "")
 
         ' The pre-edit key is kept for IdentTab_RowChanged, which decides between insert and
         ' rename with it.
@@ -334,6 +334,8 @@ Partial Public Class Win
 
             Catch ex As Exception
                 SaveLog("", ex)
+                ' The row stays in the database, so it comes back in the grid.
+                Ident_Reload()
             Finally
                 MySQLco1.Close()
             End Try
@@ -371,7 +373,8 @@ Partial Public Class Win
             CI = CType(MyCmd1.ExecuteScalar, Integer)
 
         Catch ex As Exception
-            SaveLog("", ex)
+            ' Not known whether the identity exists: neither inserted nor renamed.
+            SaveLog("", ex) : Exit Sub
         Finally
             MySQLco1.Close()
         End Try
@@ -392,7 +395,7 @@ Partial Public Class Win
                  "INSERT INTO [Identity] (CO_ID, Description) VALUES (@CO, @DE);" & SQLstr, _
                  MySQLco1)
                 MyCmd1.Parameters.AddWithValue("@CO", CType(e.Row(COC1), String))
-                MyCmd1.Parameters.AddWithValue("@DE", CType(e.Row(COC2), String))
+                MyCmd1.Parameters.AddWithValue("@DE", e.Row(COC2).ToString)
                 MyCmd1.ExecuteNonQuery()
 
             Catch ex As Exception
@@ -413,7 +416,7 @@ Partial Public Class Win
                  " WHERE (CO_ID = @OLD)", _
                  MySQLco1)
                 MyCmd1.Parameters.AddWithValue("@CO", CType(e.Row(COC1), String))
-                MyCmd1.Parameters.AddWithValue("@DE", CType(e.Row(COC2), String))
+                MyCmd1.Parameters.AddWithValue("@DE", e.Row(COC2).ToString)
                 MyCmd1.Parameters.AddWithValue("@OLD", If(CODG_OldCO, ""))
                 MyCmd1.ExecuteNonQuery()
 

@@ -118,7 +118,8 @@ Partial Public Class Win
                     lastCO = arr(0)
                 End If
                 '
-                If arr(1) <> "NIL" Then
+                ' An identity without insertions comes as '' (the outer join) or 'NIL': no child.
+                If arr(1) <> "NIL" And arr(1) <> "" Then
                     nod = noa.Nodes.Add(arr(1))
                     If arr(1) = PR AndAlso lastCO = CO Then
                         If Highlight Then
@@ -251,10 +252,12 @@ Partial Public Class Win
                     DVR_Kat.Items.Add(dr("Kategorie"))
                 End While
             Catch ex As Exception
+                SaveLog("", ex)
             Finally
                 dr.Close()
             End Try
         Catch ex As Exception
+            SaveLog("", ex)
         Finally
             cn.Close()
         End Try
@@ -340,6 +343,15 @@ Partial Public Class Win
         '
     End Sub
     '
+    ''' <summary>
+    ''' One argument of a command line in double quotes: a quote inside is escaped (\"), as are the
+    ''' backslashes before it or before the closing quote, so the started program reads it back whole.
+    ''' </summary>
+    Private Shared Function CmdArg(ByVal S As String) As String
+        S = System.Text.RegularExpressions.Regex.Replace(S, "(\\*)""", "$1$1\""")
+        Return """" & System.Text.RegularExpressions.Regex.Replace(S, "(\\+)$", "$1$1") & """"
+    End Function
+    '
     Private Sub DeVkTV_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeVkTV.DoubleClick
         '
         If DeVkCO = "" Or DeVkPR = "" Then
@@ -382,7 +394,8 @@ Partial Public Class Win
                             prog = rk.GetValue("")
                             opef = True
                             prog = prog.Substring(0, prog.IndexOf(""" """) + 1)
-                            prog &= " -u " & OP & " -p " & PW & " -o """ & DeVkCO & """ """ & DeVkPR & """"
+                            ' Each argument quoted, so that a space or quote in it reaches the editor as written.
+                            prog &= " -u " & CmdArg(OP) & " -p " & CmdArg(PW) & " -o " & CmdArg(DeVkCO) & " " & CmdArg(DeVkPR)
                             Shell(prog, AppWinStyle.Hide)
                         End If
                     End If
@@ -472,7 +485,7 @@ Partial Public Class Win
             SaveLog("", ex)
             Exit Sub
         Finally
-            dr.Close()
+            If Not dr Is Nothing Then dr.Close()
             cn.Close()
         End Try
         '
@@ -495,7 +508,7 @@ Partial Public Class Win
                 SaveLog("", ex)
                 Exit Sub
             Finally
-                dr.Close()
+                If Not dr Is Nothing Then dr.Close()
                 cn.Close()
             End Try
         Next

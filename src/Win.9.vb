@@ -173,7 +173,7 @@ Partial Public Class Win
                 Cmd1.Parameters.AddWithValue("@ID", TrV_ID)
                 Cmd1.ExecuteNonQuery()
             Catch ex As Exception
-                Debug.WriteLine(ex.ToString)
+                SaveLog("", ex) : Exit Sub
             Finally
                 Cn1.Close()
             End Try
@@ -194,14 +194,14 @@ Partial Public Class Win
             Uhol = False
             P1f = #1/1/2100#    ' Predvoleny datum
             DT = Row.Item(0).Split(DT_Del)
-            If DT.Length = 3 AndAlso (Val(DT(0)) > 0 And Val(DT(1)) > 0 And Val(DT(2) > 0)) Then
+            If DT.Length = 3 AndAlso (Val(DT(0)) > 0 And Val(DT(1)) > 0 And Val(DT(2)) > 0) Then
                 P1f = DateTime.Parse(Row.Item(0))
             End If
 
             ' If Row.Item(1) is not a date, the end defaults to one month after the start.
             P1t = P1f.AddMonths(1) ' Predvoleny datum
             DT = Row.Item(1).Split(DT_Del)
-            If DT.Length = 3 AndAlso (Val(DT(0)) > 0 And Val(DT(1)) > 0 And Val(DT(2) > 0)) Then
+            If DT.Length = 3 AndAlso (Val(DT(0)) > 0 And Val(DT(1)) > 0 And Val(DT(2)) > 0) Then
                 P1t = DateTime.Parse(Row.Item(1))
             End If
 
@@ -270,8 +270,9 @@ Partial Public Class Win
         Dim I As Integer
         Dim T As Data_PlanTab
         Dim MY_ID As Integer
-        ' This local hides the class field Columns; the field is not filled here.
-        Dim Columns As SortedList
+        ' This local hides the class field Columns; the field is not filled here. It keeps the
+        ' rows in the order of the query.
+        Dim Columns As Collections.Specialized.OrderedDictionary
 
         Dim Row As DataRow
         Dim DV As DataView
@@ -286,7 +287,7 @@ Partial Public Class Win
             RemoveHandler Tab.RowDeleting, AddressOf MyTable_RowDeleting
 
             Dim S As String = ""
-            Columns = New SortedList
+            Columns = New Collections.Specialized.OrderedDictionary
             Try
                 ' zmena, vymena con alebo tab alebo data => nacitanie novych dat.
                 Conn = New SqlConnection(CONstr)
@@ -313,20 +314,19 @@ Partial Public Class Win
                         T.Su = Rdr.Item("Su")
                         T.SCH = Rdr.Item("SCH_ID")
 
-                        ' The SortedList is keyed by IID, so the grid lists plans in IID order,
-                        ' not in the ORDER BY order of the query. A duplicate IID throws here and
-                        ' ends the read; the rows added before it are kept.
+                        ' Keyed by IID, in the ORDER BY order of the query. A duplicate IID throws
+                        ' here and ends the read; the rows added before it are kept.
                         Columns.Add(Rdr.Item("IID"), T)
                         ' Resets T so that no value carries over into the next row.
                         T = Nothing
                     End While
                 Catch ex As Exception
-
+                    SaveLog("CreateDataSource", ex)
                 Finally
                     Rdr.Close()
                 End Try
             Catch ex As Exception
-                Debug.WriteLine(ex.ToString)
+                SaveLog("CreateDataSource", ex)
             Finally
                 Conn.Close()
             End Try
@@ -336,7 +336,7 @@ Partial Public Class Win
             ' Column order 0..12 must match PLAN_Col: dates, SCH, times, seven weekday flags, IID.
             For Each MY_ID In Columns.Keys
                 Row = Tab.NewRow
-                With CType(Columns(MY_ID), Data_PlanTab)
+                With CType(Columns(CObj(MY_ID)), Data_PlanTab)
                     ' Day and month without leading zeros, 24-hour clock without a leading zero on
                     ' the hour.
                     Row.Item(0) = Format(.DF, "d.M.yyyy H:mm")
@@ -491,15 +491,17 @@ Partial Public Class Win
 #Region " Pomocne funkcie "
 
     Private Sub CreateControlFile(ByVal File As String)
+        Dim Tries As Integer = 0
 Step0:
         Try
-            ' Creating the empty file is the signal; False truncates an existing one. On any error
-            ' it jumps back and tries again, so the call does not return while the file cannot be
-            ' created.
+            ' Creating the empty file is the signal; False truncates an existing one. On an error
+            ' it waits a moment and tries again, ten times in all, then reports the failure.
             Dim SWR As New System.IO.StreamWriter(Control_Dir & "\" & File & ".ctrl", False)
             SWR.Close()
         Catch ex As Exception
-            GoTo Step0
+            Tries += 1
+            If Tries < 10 Then Threading.Thread.Sleep(100) : GoTo Step0
+            SaveLog("CreateControlFile", ex)
         End Try
     End Sub
 

@@ -42,7 +42,7 @@ Partial Public Class Win
                                         "(TimeFrom = 0) AND (TimeTo = 1440) AND (Mo=1) AND (Tu=1) AND (We=1) AND (Th=1) AND (Fr=1) AND (Sa=1) AND (Su=1)", conn)
                     cmd.ExecuteNonQuery()
                 Catch ex As Exception
-                    Debug.WriteLine(ex.ToString)
+                    SaveLog("", ex) : Exit Sub
                 Finally
                     conn.Close()
                 End Try
@@ -90,7 +90,7 @@ Partial Public Class Win
                 SaveLog("", ex)
                 Exit Sub
             Finally
-                dr.Close()
+                If Not dr Is Nothing Then dr.Close()
                 conn.Close()
             End Try
 

@@ -88,6 +88,16 @@ Public Module Harness
         Next
     End Sub
 
+    ''' <summary>Runs Job on a thread of its own after Seconds: a folder that comes back, or comes later.</summary>
+    Public Function Later(ByVal Seconds As Integer, ByVal Job As Action) As Threading.Thread
+        Dim T As New Threading.Thread(Sub()
+                                          Threading.Thread.Sleep(Seconds * 1000)
+                                          Job()
+                                      End Sub)
+        T.Start()
+        Return T
+    End Function
+
     ''' <summary>Runs T-SQL on TTX_Pool; returns the first value it selects.</summary>
     Public Function Sql(ByVal Batch As String) As Object
         Using C As New SqlConnection(Win.CONstr)

@@ -47,6 +47,12 @@ Public Class LinkTests
         Assert.Equal("Sport|200A|Reklama||", Links(W)(2))
         Assert.Equal(0, Sql("SELECT COUNT(*) FROM ImplicitniVazby WHERE TV_ID = 'Sport'"))
         Assert.True(File.Exists(Path.Combine(ControlDir, "fields_Sport.ctrl")))
+        ' A field with two default links stops the list at its channel; the list is drawn again.
+        Sql("INSERT INTO Vazby (TV_ID, PageNum, PageSubNum, FI_ID, CO_ID, PR_ID, DateFrom, DateTo) VALUES ('Nova', 100, 1, 'Reklama', 'Firma', 'Jaro', CONVERT(DATETIME, '2006-1-1', 102), CONVERT(DATETIME, '2100-01-01', 102))")
+        W.TCVKR.SelectedTab = W.VKR_Preview
+        W.TCVKR.SelectedTab = W.VKR_IV
+        Assert.False(Field(W.DV_Vazby, "updating"))
+        Sql("DELETE FROM Vazby WHERE ID = (SELECT MAX(ID) FROM Vazby)")
         ' A checked field narrows the list to it, and stays checked when the tab is shown again.
         W.DV_Filter.Nodes(0).Checked = True
         Assert.Equal({"Nova|100 |Pocasi||"}, Links(W))
@@ -122,9 +128,11 @@ Public Class LinkTests
         Dim Log As String = Recorder & ".log"
         File.Delete(Log)
         W.DeVkTV.SelectedNode = Node(W.DeVkTV, "Firma", "Jaro")
+        ' A password with a space reaches the editor as one argument.
+        Win.PW = "moje heslo"
         Raise(W.DeVkTV, "OnDoubleClick")
         WaitFor(Function() File.Exists(Log))
-        Assert.Equal("-u admin -p heslo -o Firma Jaro" & vbLf, File.ReadAllText(Log))
+        Assert.Equal("-u admin -p ""moje heslo"" -o Firma Jaro" & vbLf, File.ReadAllText(Log))
         Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Classes\Teletextová stránka")
         Raise(W.DeVkTV, "OnDoubleClick")
         Assert.Equal({"Není asociován teletextový editor..."}, Messages)
@@ -153,12 +161,19 @@ Public Class LinkTests
         Assert.Contains("SqlException", Mail)
         Assert.Contains("Checkpoint: ListSQL_Column (1)", Mail)
         ' With the server gone, the identities' tab reports by mail and the program goes on.
+        W.DeVkTV.SelectedNode = Node(W.DeVkTV, "Firma", "Jaro")
+        W.TCVKR.SelectedTab = W.VKR_IV
         StopSqlServer()
         Before = Directory.GetFiles(MailDir).Length
         W.TCVK.SelectedTab = W.TP_DeId
         WaitFor(Function() Directory.GetFiles(MailDir).Length > Before)
         Mail = File.ReadAllText(Directory.GetFiles(MailDir).OrderBy(Function(F) F).Last())
         Assert.Contains("CreateIdentData", Mail)
+        Assert.False(W.IsDisposed)
+        ' So do the insertion preview and printing.
+        W.TCVK.SelectedTab = W.TP_DeVk
+        W.TCVKR.SelectedTab = W.VKR_Preview
+        Raise(W.TBIV, "OnButtonClick", New ToolBarButtonClickEventArgs(W.VI_Print))
         Assert.False(W.IsDisposed)
     End Sub
 End Class

@@ -58,12 +58,13 @@ Public Class SchemaTests
         W.MainTC.SelectedTab = W.TPM_VP
         Assert.Equal({"Nova", "Sport"}, W.TCVP.TabPages.Cast(Of TabPage).Select(Function(P) P.Text))
         Dim Plan As DataView = CType(W.TCVP.TabPages(0).Controls(0), DataGrid).DataSource
-        Dim Row As DataRowView = Plan(0)
+        ' In the order of the query: the latest start first.
+        Dim Row As DataRowView = Plan(1)
         Assert.Equal({"Den", "360", "1320"}, {Row("Schéma"), Row("Čas od"), Row("Čas do")})
         Assert.Equal({Win.CZbool.Ano, Win.CZbool.Ne}, {CType(Row("Po"), Win.CZbool), CType(Row("Ne"), Win.CZbool)})
         Assert.Equal(#1/1/2006#, Row("Platnost od"))
         ' Read day first, as the users' Czech culture writes it.
-        Assert.Equal({#3/15/2024#, #12/31/2024#}, {Plan(1)("Platnost od"), Plan(1)("Platnost do")})
+        Assert.Equal({#3/15/2024#, #12/31/2024#}, {Plan(0)("Platnost od"), Plan(0)("Platnost do")})
         ' Sport's plans, then Nova's again: Sport keeps its own (no) schemas.
         W.TCVP.SelectedIndex = 1
         Assert.Equal(0, CType(W.TCVP.SelectedTab.Controls(0), DataGrid).DataSource.Count)
@@ -82,8 +83,8 @@ Public Class SchemaTests
         NewRow.EndEdit()
         Assert.Equal(Sql("SELECT MAX(IID) FROM [Plan]"), CInt(NewRow("ID")))
         NewRow.BeginEdit() : NewRow("Čas do") = "1430" : NewRow.EndEdit()
-        Plan(0).BeginEdit() : Plan(0)("Platnost do") = #12/31/2099# : Plan(0).EndEdit()
-        Plan(1).Delete()
+        Plan(1).BeginEdit() : Plan(1)("Platnost do") = #12/31/2099# : Plan(1).EndEdit()
+        Plan(0).Delete()
         Assert.Equal({"Den|360|1320|True|False", "Noc|1320|1430|True|False"}, Rows("SELECT SCH_ID, TimeFrom, TimeTo, Mo, Su FROM [Plan] ORDER BY IID"))
         Assert.Equal({#12/31/2099#, #1/1/2006#}, {Sql("SELECT DateTo FROM [Plan] WHERE SCH_ID = 'Den'"), Sql("SELECT DateFrom FROM [Plan] WHERE SCH_ID = 'Noc'")})
         Assert.True(File.Exists(Path.Combine(ControlDir, "plan_Nova.ctrl")))

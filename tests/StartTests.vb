@@ -46,13 +46,23 @@ Public Class StartTests
     Public Sub YesDownloadsAndRunsTheUpdater()
         Reset()
         Dim Server As Process = UpdateServer("4.00.30", 18083)
+        ' A folder not there (yet): the update fails and is reported at once, the program goes on.
+        FLogin.BaseDir = Path.Combine(Path.GetTempPath(), "garvato-later") & "/"
+        If Directory.Exists(FLogin.BaseDir) Then Directory.Delete(FLogin.BaseDir, True)
+        Dim Folder As Threading.Thread = Later(5, Sub() Directory.CreateDirectory(FLogin.BaseDir))
+        Answer("Yes", "OK")
+        Assert.True(FLogin.ProgramUpdate())
+        Assert.True(Folder.IsAlive)
+        Assert.Equal("Nepodařilo se připojit k serveru www.update-host.example", Messages.Last())
+        Folder.Join()
         ' Main sets the program's folder before the check.
         FLogin.BaseDir = AppDomain.CurrentDomain.BaseDirectory
         Dim Log As String = FLogin.BaseDir & "updater.exe.log"
         If File.Exists(Log) Then File.Delete(Log)
         Answer("Yes")
         Assert.False(FLogin.ProgramUpdate(), String.Join(";", Messages))
-        Server.Kill()
+        ' By its number: Mono takes it for ended once the updater has run.
+        Process.Start("kill", Server.Id.ToString()).WaitForExit()
         WaitFor(Function() File.Exists(Log))
         Assert.Equal("GarvaTo Admin" & vbLf, File.ReadAllText(Log))
     End Sub

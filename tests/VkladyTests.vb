@@ -40,6 +40,12 @@ Public Class VkladyTests
         Firma.EndEdit()
         Assert.Equal({"Druha", "Firma2", "Nova2"}, Rows("SELECT CO_ID FROM [Identity] ORDER BY CO_ID"))
         Assert.Equal({"Firma2|Jaro", "Firma2|NIL"}, Rows("SELECT CO_ID, PR_ID FROM Vklady WHERE CO_ID = 'Firma2' ORDER BY PR_ID"))
+        ' A description cleared to no value is stored empty.
+        Application.DoEvents()
+        Firma.BeginEdit()
+        Firma("Popis") = DBNull.Value
+        Firma.EndEdit()
+        Assert.Equal({"Firma2|"}, Rows("SELECT CO_ID, Description FROM [Identity] WHERE CO_ID = 'Firma2'"))
     End Sub
 
     <Fact>
@@ -98,6 +104,21 @@ Public Class VkladyTests
         W.DVR_But.PerformClick()
         Assert.Equal({"Druha|Jaro 2"}, Rows("SELECT CO_ID, PR_ID FROM Vklady WHERE PR_ID <> 'NIL'"))
         Assert.Equal("Jaro 2", Node(W.DeVkTV, "Druha", "Jaro 2").Text)
+        ' With the control folder out of reach for a while, the save does not wait for it: the
+        ' failure is mailed.
+        Directory.Delete(ControlDir, True)
+        File.WriteAllText(ControlDir, "")
+        Dim Back As Threading.Thread = Later(5, Sub()
+                                                    File.Delete(ControlDir)
+                                                    Directory.CreateDirectory(ControlDir)
+                                                End Sub)
+        W.DeVkTV.SelectedNode = Node(W.DeVkTV, "Druha", "Jaro 2")
+        W.DVR_Kat.Text = "Zpravy"
+        W.DVR_But.PerformClick()
+        Assert.True(Back.IsAlive)
+        Back.Join()
+        Assert.Equal({"Zpravy"}, Rows("SELECT Kategorie FROM Vklady WHERE PR_ID = 'Jaro 2'"))
+        Assert.Contains("Checkpoint: CreateControlFile", File.ReadAllText(Directory.GetFiles(MailDir).OrderBy(Function(F) F).Last()))
     End Sub
 
     ''' <summary>Fills the new-insertion dialog and presses its button.</summary>
@@ -143,7 +164,6 @@ Public Class VkladyTests
                    Next
                    Prototype("Ja/ro", "3", "2")(F)
                    Prototype("Jaro", "3", "2")(F)
-                   ' After a refused name the first close is held back.
                    P.Close()
                    P.Close()
                End Sub)

@@ -1,6 +1,7 @@
 ' Stand-in for the host programs that GarvaTo starts (the maker's updater, the teletext editor, the
 ' browser that prints): it only records that it ran. Each run adds a line with its arguments to
-' <its own file>.log and keeps a copy of every file named in them beside itself.
+' <its own file>.log (one holding a space in quotes) and keeps a copy of every file named in them
+' beside itself.
 ' "Recorder.exe --register" registers it in Mono's registry as the teletext editor, under the class
 ' "Teletextová stránka", as the program looks it up.
 Module Recorder
@@ -13,7 +14,7 @@ Module Recorder
             Key.Close()
             Return
         End If
-        File.AppendAllText(Self & ".log", String.Join(" ", Args) & vbLf)
+        File.AppendAllText(Self & ".log", String.Join(" ", Args.Select(Function(A) If(A.Contains(" "), """" & A & """", A))) & vbLf)
         For Each A As String In Args
             If File.Exists(A) Then File.Copy(A, Path.Combine(Path.GetDirectoryName(Self), Path.GetFileName(A.Replace("\"c, "/"c))), True)
         Next
