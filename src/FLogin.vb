@@ -179,7 +179,7 @@ Public Class FLogin
                     System.IO.File.Delete(BaseDir + "updater.exe")
                     Exit While
                 Catch ex As Exception
-                    ' Locked or read-only: it stays, and a download overwrites it.
+                    ' Locked or read-only: it stays, and the check goes on.
                     Exit While
                 End Try
             End While

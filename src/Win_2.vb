@@ -283,7 +283,8 @@ Partial Public Class Win
             Exit Sub
         End If
         If DVR_CI Then
-            DeVk_Reload(Nothing, Nothing, DeVkTV, False, "")
+            ' Selected again under its new identity, so the next save finds it.
+            DeVk_Reload(DVR_ID.Text, DVR_Name.Text, DeVkTV, False, "")
         Else
             DeVkTV.SelectedNode.Text = DVR_Name.Text
         End If

@@ -99,7 +99,7 @@ Public Class VkladyTests
         Assert.True(File.Exists(Path.Combine(ControlDir, "fields_Nova.ctrl")))
         W.DVR_Show.Checked = False
         Assert.Equal(False, Sql("SELECT Show FROM Vklady WHERE PR_ID = 'Jaro 2'"))
-        ' Moved to another identity, the insertion is listed under it.
+        ' Moved to another identity, the insertion is listed and stays selected under it.
         W.DVR_ID.SelectedItem = "Druha"
         W.DVR_But.PerformClick()
         Assert.Equal({"Druha|Jaro 2"}, Rows("SELECT CO_ID, PR_ID FROM Vklady WHERE PR_ID <> 'NIL'"))
@@ -112,7 +112,6 @@ Public Class VkladyTests
                                                     File.Delete(ControlDir)
                                                     Directory.CreateDirectory(ControlDir)
                                                 End Sub)
-        W.DeVkTV.SelectedNode = Node(W.DeVkTV, "Druha", "Jaro 2")
         W.DVR_Kat.Text = "Zpravy"
         W.DVR_But.PerformClick()
         Assert.True(Back.IsAlive)
