@@ -398,7 +398,7 @@ Partial Public Class Win
             Comm.Parameters.AddWithValue("@ID", dID)
             Comm.ExecuteNonQuery()
         Catch ex As Exception
-            SaveLog("MyTable_RowDeleted", ex)
+            SaveLog("MyTable_RowDeleted", ex) : Exit Sub
         Finally
             Conn.Close()
         End Try
@@ -443,7 +443,7 @@ Partial Public Class Win
             End If
         Catch ex As Exception
             PL_InitDone = True
-            SaveLog("MyTable_RowChanged", ex)
+            SaveLog("MyTable_RowChanged", ex) : Exit Sub
         Finally
             Conn.Close()
         End Try
