@@ -396,7 +396,7 @@ Partial Public Class Win
     Private Sub NP_Bfind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NP_Bfind.Click 'Hledani volne stranky
         Dim Jump_From As Integer = 99
         Select Case NodeLevel(PGtree.SelectedNode)
-            Case 1 : Jump_From = Val(PGtree.SelectedNode.Text(PGtree.SelectedNode.Text.Length - 1)) * Max_FIs - 1
+            Case 1 : Jump_From = Val(PGtree.SelectedNode.Text(PGtree.SelectedNode.Text.Length - 1)) * 100 - 1
             Case 2 : Jump_From = Val(PGtree.SelectedNode.Text)
             Case 3 : Jump_From = Val(PGtree.SelectedNode.Text.Substring(0, 3))
         End Select

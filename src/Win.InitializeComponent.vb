@@ -807,7 +807,7 @@ Partial Public Class Win
         Me.Label8.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(238, Byte))
         Me.Label8.Location = New System.Drawing.Point(8, 16)
         Me.Label8.Name = "Label8"
-        Me.Label8.Size = New System.Drawing.Size(Max_VKlen, 16)
+        Me.Label8.Size = New System.Drawing.Size(50, 16)
         Me.Label8.TabIndex = 0
         Me.Label8.Text = "Umístění"
         '
@@ -988,7 +988,7 @@ Partial Public Class Win
         'CH1
         '
         Me.CH1.Text = "Název"
-        Me.CH1.Width = Max_FIs
+        Me.CH1.Width = 100
         '
         'CH2
         '
@@ -1701,7 +1701,7 @@ Partial Public Class Win
         '
         Me.Label37.Location = New System.Drawing.Point(208, 8)
         Me.Label37.Name = "Label37"
-        Me.Label37.Size = New System.Drawing.Size(Max_FIs, 16)
+        Me.Label37.Size = New System.Drawing.Size(100, 16)
         Me.Label37.TabIndex = 2
         Me.Label37.Text = "Barva textu"
         '
@@ -1709,7 +1709,7 @@ Partial Public Class Win
         '
         Me.Label38.Location = New System.Drawing.Point(16, 8)
         Me.Label38.Name = "Label38"
-        Me.Label38.Size = New System.Drawing.Size(Max_FIs, 16)
+        Me.Label38.Size = New System.Drawing.Size(100, 16)
         Me.Label38.TabIndex = 2
         Me.Label38.Text = "Barva pozadí"
         '

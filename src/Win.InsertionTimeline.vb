@@ -205,7 +205,7 @@ Partial Public Class Win
                 PV_Main.Items.Clear()
                 PV_Main.Columns.Clear()
 
-                PV_Main.Columns.Add("Interval", Max_FIs, HorizontalAlignment.Left)
+                PV_Main.Columns.Add("Interval", 100, HorizontalAlignment.Left)
 
                 Dim CW As String
                 For Each CK In Columns.Keys

@@ -437,7 +437,7 @@ Partial Public Class Win
                 PGtree.Nodes.Clear()
                 PGtree.Nodes.Add("Schéma " & SCH_ID)
                 ' !!! HARD CODED
-                SetIcon(PGtree.Nodes(0), 2)
+                SetIcon(PGtree.Nodes(0), I_CH)
 
                 ' Vyber
                 PGtree.SelectedNode = PGtree.Nodes(0)
@@ -580,7 +580,7 @@ JMP1:
                 X.Nodes.Add("Magazín " & I.ToString)
                 X.Nodes(I - 1).Nodes.Add(S_E1)
                 ' !!! HARD CODED
-                SetIcon(X.Nodes(I - 1), 3)
+                SetIcon(X.Nodes(I - 1), I_Dir)
             Next
 
             PGtree.EndUpdate()

@@ -41,9 +41,9 @@ Partial Public Class Win
             ' The channel comes from the tab caption three parents above the tree, and the schema
             ' comes from the tree's own tab page.
             Flt = "(TV_ID = '" & ADA(X.TreeView.Parent.Parent.Parent.Text) & "') AND (SCH_ID = '" & ADA(X.TreeView.Parent.Text) & "')"
-            ' Counts rows per PageNum within one magazine of Max_FIs pages. For example, Mag = 3
+            ' Counts rows per PageNum within one magazine of 100 pages. For example, Mag = 3
             ' covers 300 to 399. FlsA then maps each PageNum to its row count.
-            ListSQL(1, "count(*)", "Pages", Flt & " AND (PageNum BETWEEN " & (Mag * Max_FIs).ToString() & " AND " & (Mag * Max_FIs + 99).ToString() & ")", _
+            ListSQL(1, "count(*)", "Pages", Flt & " AND (PageNum BETWEEN " & (Mag * 100).ToString() & " AND " & (Mag * 100 + 99).ToString() & ")", _
             "PageNum", _
             "PageNum", "PageNum", FlsA, Nothing, Nothing, Nothing, Nothing, Nothing)
 
@@ -52,7 +52,7 @@ Partial Public Class Win
             ' are left to the rotation branch.
             ListSQL(2, "SourceDir,SourceFile", "Pages", Flt & " AND (PageNum IN " & _
             "(SELECT PageNum FROM " & _
-            "(SELECT PageNum, COUNT(*) AS Pocet FROM Pages WHERE " & Flt & " AND (PageNum BETWEEN " & (Mag * Max_FIs).ToString() & " AND " & (Mag * Max_FIs + 99).ToString() & ") GROUP BY PageNum) DERIVEDTBL " & _
+            "(SELECT PageNum, COUNT(*) AS Pocet FROM Pages WHERE " & Flt & " AND (PageNum BETWEEN " & (Mag * 100).ToString() & " AND " & (Mag * 100 + 99).ToString() & ") GROUP BY PageNum) DERIVEDTBL " & _
             "WHERE (Pocet = 1)) " & _
             ")", "", "PageNum", "PageNum", FlsB, FlsC, Nothing, Nothing, Nothing, Nothing)
 
@@ -77,13 +77,13 @@ Partial Public Class Win
                     ' A page with several rows gets a placeholder child S_E2 so the node shows an
                     ' expander.
                     If FlsA(CompLV) > 1 Then
-                        SetIcon(X.Nodes(CompInd), 4)
+                        SetIcon(X.Nodes(CompInd), I_Fly)
                         X.Nodes(CompInd).Nodes.Add(S_E2)
                     ElseIf FlsA(CompLV) = 1 Then
                         ' Date directories are marked without checking the disk.
                         If IsDateDir(CType(FlsB(CompLV), String)) Then ' => je to DATA!
                             X.Nodes(CompInd).BackColor = Color.LightSkyBlue
-                            SetIcon(X.Nodes(CompInd), 5)
+                            SetIcon(X.Nodes(CompInd), I_File)
                         Else
                             Dim OneFile As String
                             ' Slashes are normalised and trailing backslashes stripped before one
@@ -103,10 +103,10 @@ Partial Public Class Win
                             OneFile += "\" + FlsC(CompLV)
                             If File.Exists(OneFile) Then
                                 X.Nodes(CompInd).BackColor = Color.LightGreen
-                                SetIcon(X.Nodes(CompInd), 5)
+                                SetIcon(X.Nodes(CompInd), I_File)
                             Else
                                 X.Nodes(CompInd).BackColor = Color.Salmon
-                                SetIcon(X.Nodes(CompInd), 1)
+                                SetIcon(X.Nodes(CompInd), I_NA)
                             End If
                         End If
                     End If
@@ -156,7 +156,7 @@ Partial Public Class Win
                     X.Nodes.Add(PGnum.ToString() & Chr(LV + 64))
                     If IsDateDir(CType(FlsPath(LV), String)) Then ' => je to DATA!
                         X.Nodes(CompInd).BackColor = Color.LightSkyBlue
-                        SetIcon(X.Nodes(CompInd), 5)
+                        SetIcon(X.Nodes(CompInd), I_File)
                     Else
                         OneFile = FlsPath(LV).Replace("/", "\")
                         LoopPath = True
@@ -172,10 +172,10 @@ Partial Public Class Win
                         OneFile += "\" + FlsFile(LV)
                         If File.Exists(OneFile) Then
                             X.Nodes(CompInd).BackColor = Color.LightGreen
-                            SetIcon(X.Nodes(CompInd), 5)
+                            SetIcon(X.Nodes(CompInd), I_File)
                         Else
                             X.Nodes(CompInd).BackColor = Color.Salmon
-                            SetIcon(X.Nodes(CompInd), 1)
+                            SetIcon(X.Nodes(CompInd), I_NA)
                         End If
                     End If
                     CompInd += 1

@@ -256,9 +256,9 @@ Partial Public Class Win
         TraceStep("FIELDS_Load")
         Dim Co As SqlConnection
         Dim Rd As SqlDataReader
-        Dim Id(100), Ids As String
-        Dim Zs(100) As Integer
-        Dim Def(100) As Boolean
+        Dim Id(Max_FIs), Ids As String
+        Dim Zs(Max_FIs) As Integer
+        Dim Def(Max_FIs) As Boolean
         Dim I As Short = 0
         Dim J As Short = 0
         TP_Fields.Enabled = True

@@ -112,13 +112,13 @@ Partial Public Class Win
 
         Ok = True
         S = NP_PGnumber.Text.ToUpper
-        ' The first three characters must be a page number from 100 (Max_FIs) to 899. When the
+        ' The first three characters must be a page number from 100 to 899. When the
         ' text is exactly four long, the fourth must be a letter A to Z (1 to 26), so "150C" gives
         ' page 150, subpage 3.
         If Ok AndAlso (S.Length < 3) Then Ok = False
         If Ok Then
             V = CType(Val(S.Substring(0, 3)), Short)
-            If (V < Max_FIs) Or (V > 899) Then Ok = False
+            If (V < 100) Or (V > 899) Then Ok = False
         End If
         If Ok And (S.Length = 4) Then
             V = CType(Asc(S.Substring(3, 1)) - 64, Short)
@@ -334,7 +334,7 @@ Partial Public Class Win
             OBJ.Nodes.Clear()
 
             OBJ.Nodes.Add("Schéma " + SCH_ID)
-            SetIcon(OBJ.Nodes(0), 2)
+            SetIcon(OBJ.Nodes(0), I_CH)
             OBJ.SelectedNode = OBJ.Nodes(0)
             OBJ.Nodes(0).Nodes.Add(S_E0)
             OBJ.EndUpdate()
@@ -354,8 +354,8 @@ Partial Public Class Win
 
     Private Sub PGtree_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
         If e.KeyCode = Keys.Delete Then
-            ' Numbers below Max_FIs (100) are not pages, so Delete does nothing for them.
-            If PGnum >= Max_FIs Then
+            ' Numbers below 100 are not pages, so Delete does nothing for them.
+            If PGnum >= 100 Then
                 Dim CON As SqlConnection
                 Dim CMD As SqlCommand
                 Dim N As Short
@@ -509,8 +509,8 @@ Partial Public Class Win
 
         ' Both ends must be pages from 100 to 899 with From not above To. Non-numeric text gives 0
         ' and disables the button.
-        RM_Button.Enabled = (RM_Schema.Text <> "") And (F >= Max_FIs) And (F <= 899) And _
-            (T >= Max_FIs) And (T <= 899) And (F <= T)
+        RM_Button.Enabled = (RM_Schema.Text <> "") And (F >= 100) And (F <= 899) And _
+            (T >= 100) And (T <= 899) And (F <= T)
     End Sub
 
     Private Sub RM_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RM_Button.Click

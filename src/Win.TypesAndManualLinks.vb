@@ -210,11 +210,11 @@ Partial Public Class Win
                     Dim PageNum2 As String = ""
                     Dim FI As String = ""
                     While R.Read
-                        ' Integer division by Max_FIs gives the magazine, so page 312 falls under
+                        ' Integer division by 100 gives the magazine, so page 312 falls under
                         ' magazine 3. A new magazine node starts only when this value differs from
                         ' the previous row's.
-                        If PageNum <> R("PageNum") \ Max_FIs Then
-                            PageNum = R("PageNum") \ Max_FIs
+                        If PageNum <> R("PageNum") \ 100 Then
+                            PageNum = R("PageNum") \ 100
                             N1 = VKRPe_FI.Nodes.Add("Magazín " & PageNum.ToString)
                             LastSubNum = ""
                         End If
