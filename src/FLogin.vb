@@ -183,11 +183,11 @@ Public Class FLogin
                     Exit While
                 End Try
             End While
-            Select Case New Version(V.Trim).CompareTo(New Version("4.00.26"))
+            Select Case New Version(V.Trim).CompareTo(New Version(Win._VERSION))
                 Case 0 : If Not StartUp Then MsgBox("Nenalezena žádná novější verze tohoto programu.", _
                                                     MsgBoxStyle.Information, "Aktualizace")
                 Case Is > 0
-                    If MsgBox("Nalezena verze " & V & " Teletextového administrátoru." & CRLF & "Nainstalovaná verze je " & "4.00.26" & _
+                    If MsgBox("Nalezena verze " & V & " Teletextového administrátoru." & CRLF & "Nainstalovaná verze je " & Win._VERSION & _
                             "." & CRLF & "Přejete si provést aktualizaci programu?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Aktualizace") = MsgBoxResult.Yes Then
                         RQ = CType(WebRequest.Create(ActURL & "/updater.exe"), HttpWebRequest)
                         RQ.AllowAutoRedirect = False

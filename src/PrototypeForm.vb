@@ -45,7 +45,7 @@ Public Class PrototypeForm
             BAK = False
             Return
         End If
-        If NewAsset.Length > 50 Then NewAsset = NewAsset.Substring(0, 50)
+        If NewAsset.Length > Win.Max_VKlen Then NewAsset = NewAsset.Substring(0, Win.Max_VKlen)
         Dim CON As SqlConnection
         Dim XC As Integer
         Dim SCD As SqlCommand
@@ -85,7 +85,7 @@ Public Class PrototypeForm
         Dim CON As SqlConnection
         Dim SCD As SqlCommand
         Dim SDR As SqlDataReader
-        S_TIT = "GarvaTo"
+        S_TIT = Win.S_TIT
         CONstr = Win.CONstr
 
         Dim I As Integer

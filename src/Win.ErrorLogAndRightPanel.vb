@@ -11,8 +11,8 @@ Partial Public Class Win : Inherits System.Windows.Forms.Form
     Sub SaveLog(Optional ByVal TXT As String = "", Optional ByVal EXD As Exception = Nothing)
         Dim RTXT As String
         RTXT = ""
-        RTXT &= "Version: 4.00.26" & vbCrLf
-        RTXT &= "Release: 2006-07-27" & vbCrLf
+        RTXT &= "Version: " & _VERSION & vbCrLf
+        RTXT &= "Release: " & _RELEASE & vbCrLf
         ' A checkpoint line is added only when TXT is not empty.
         If TXT <> "" Then RTXT &= "Checkpoint: " & TXT & CRLF
         RTXT &= Format(Now, "yyyy-MM-dd HH:mm:ss") & vbCrLf & _

@@ -226,7 +226,7 @@ Partial Public Class Win
                 P3d = 0 ' Kazdy den
             End If
 
-            If Row.Item(3) = "---" Then
+            If Row.Item(3) = TM_Empty Then
                 P2f = 0
             Else
                 ' "HH:MM" becomes minutes since midnight, e.g. "07:30" gives 7*60+30 = 450. A
@@ -236,7 +236,7 @@ Partial Public Class Win
                 P2f = Val(DT(0)) * 60 + Val(DT(1))
             End If
 
-            If Row.Item(4) = "---" Then
+            If Row.Item(4) = TM_Empty Then
                 P2t = 0
             Else
                 DT = Row.Item(4).Split(":", 3)

@@ -55,10 +55,10 @@ Partial Public Class Win
         P2f = 0
         P2t = 0
         P4s = ""
-        ' The "---" entries at both ends let the value 1 mean Monday and 7 mean Sunday without
+        ' The DW_Empty entries at both ends let the value 1 mean Monday and 7 mean Sunday without
         ' shifting the index. Keep all nine entries.
-        DnyC = New String() {"---", "1-Pondělí", "2-Úterý", "3-Středa", "4-Čtvrtek", "5-Pátek", "6-Sobota", "7-Neděle", "---"}
-        Dny = New String() {"---", "Pondělí", "Úterý", "Středa", "Čtvrtek", "Pátek", "Sobota", "Neděle", "---"}
+        DnyC = New String() {DW_Empty, "1-Pondělí", "2-Úterý", "3-Středa", "4-Čtvrtek", "5-Pátek", "6-Sobota", "7-Neděle", DW_Empty}
+        Dny = New String() {DW_Empty, "Pondělí", "Úterý", "Středa", "Čtvrtek", "Pátek", "Sobota", "Neděle", DW_Empty}
         ' CZOrig and CZdest are matched by position: each character maps to the one at the same
         ' index in the other string. Both hold 32 characters, so any edit must change both in the
         ' same place.
