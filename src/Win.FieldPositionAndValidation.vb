@@ -337,12 +337,12 @@ Partial Public Class Win
         OBJ.SelectionLength = 0
         If I >= 0 Then OBJ.SelectionStart = I
         ' The text is compared as a Double, so with Max 40 an entry of "45" becomes "40".
-        If CDbl(Val(OBJ.Text)) > Max Then
+        If Val(OBJ.Text) > Max Then
             OBJ.Text = Max.ToString
             WasErr = True
             WasCorr = True
         End If
-        If CDbl(Val(OBJ.Text)) < Min Then
+        If Val(OBJ.Text) < Min Then
             OBJ.Text = Min.ToString
             WasErr = True
             WasCorr = True

@@ -21,12 +21,12 @@ Partial Public Class Win
     Private Sub Right_Move()
         Try
             Dim obj As Object
-            For Each obj In DirectCast(DirectCast(TCSC.SelectedTab.Controls(0), TabControl).SelectedTab, Control).Controls
+            For Each obj In DirectCast(TCSC.SelectedTab.Controls(0), TabControl).SelectedTab.Controls
                 If obj.GetType.ToString = "System.Windows.Forms.TreeView" Then Right_Refresh(CType(obj, TreeView))
             Next
             TCSC.SuspendLayout()
             TCR.Parent.Controls.Remove(TCR)
-            DirectCast(DirectCast(TCSC.SelectedTab.Controls(0), TabControl).SelectedTab, Control).Controls.Add(TCR)
+            DirectCast(TCSC.SelectedTab.Controls(0), TabControl).SelectedTab.Controls.Add(TCR)
             TPM_SCH.Dock = DockStyle.Fill
             DirectCast(TCSC.SelectedTab.Controls(0), TabControl).Dock = DockStyle.Fill
             TCSC.Dock = DockStyle.Fill

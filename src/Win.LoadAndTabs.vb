@@ -468,7 +468,7 @@ Partial Public Class Win
 JMP1:
 
         ' Right_Move runs only when the current schema page holds exactly one control, its tree.
-        If CType(CType(TCSC.SelectedTab.Controls(0), TabControl).SelectedTab.Controls, Control.ControlCollection).Count = 1 Then
+        If CType(TCSC.SelectedTab.Controls(0), TabControl).SelectedTab.Controls.Count = 1 Then
             Call Right_Move()
         End If
 

@@ -87,41 +87,41 @@ Partial Public Class Win
             ' Another link counts only when its text is non-empty and its page reference parses to
             ' 100–899. Val reads "abc" as 0, so such a link adds nothing.
             If (OBJ IsNot Me.rTXT) And rTXT.Text.Length > 0 And Val(rREF.Text) >= 100 And Val(rREF.Text) <= 899 Then
-                i += CType(rTXT.Text.Length + 3, Int16)
+                i += rTXT.Text.Length + 3
             End If
             If (OBJ IsNot Me.gTXT) And gTXT.Text.Length > 0 And Val(gREF.Text) >= 100 And Val(gREF.Text) <= 899 Then
-                i += CType(gTXT.Text.Length + 3, Int16)
+                i += gTXT.Text.Length + 3
             End If
             If (OBJ IsNot Me.yTXT) And yTXT.Text.Length > 0 And Val(yREF.Text) >= 100 And Val(yREF.Text) <= 899 Then
-                i += CType(yTXT.Text.Length + 3, Int16)
+                i += yTXT.Text.Length + 3
             End If
             If (OBJ IsNot Me.bTXT) And bTXT.Text.Length > 0 And Val(bREF.Text) >= 100 And Val(bREF.Text) <= 899 Then
-                i += CType(bTXT.Text.Length + 3, Int16)
+                i += bTXT.Text.Length + 3
             End If
-            i += CType(3, Int16)
+            i += 3
 
             ' This is the room left for OBJ out of 40. Each counted link takes its length + 3,
             ' plus a fixed 3. Example: others "News" (ref 100) and "Sport" (ref 200) give 7 + 8 +
             ' 3 = 18, leaving 22. If the others already use 40 or more, the value passed is zero
             ' or negative.
-            Val_STR(OBJ, CType(40 - i, Int16))
+            Val_STR(OBJ, 40 - i)
 
             If Chg And CL_Check Then
                 i = 0
-                If rTXT.Text.Length > 0 Then i += CType(3, Int16)
-                i += CType(rTXT.Text.Length, Int16)
-                If gTXT.Text.Length > 0 Then i += CType(3, Int16)
-                i += CType(gTXT.Text.Length, Int16)
-                If yTXT.Text.Length > 0 Then i += CType(3, Int16)
-                i += CType(yTXT.Text.Length, Int16)
-                If bTXT.Text.Length > 0 Then i += CType(3, Int16)
-                i += CType(bTXT.Text.Length, Int16)
+                If rTXT.Text.Length > 0 Then i += 3
+                i += rTXT.Text.Length
+                If gTXT.Text.Length > 0 Then i += 3
+                i += gTXT.Text.Length
+                If yTXT.Text.Length > 0 Then i += 3
+                i += yTXT.Text.Length
+                If bTXT.Text.Length > 0 Then i += 3
+                i += bTXT.Text.Length
                 If i > 40 Then
                     Do While i > 40
                         Dim k As String
                         Dim t As Int16
                         k = ""
-                        t = CType(OBJ.SelectionStart, Int16)
+                        t = OBJ.SelectionStart
                         If t > 1 Then k += OBJ.Text.Substring(0, t - 1)
                         If t < OBJ.Text.Length Then k += OBJ.Text.Substring(t, OBJ.Text.Length - t)
                         CL_Check = False
@@ -129,7 +129,7 @@ Partial Public Class Win
                         CL_Check = True
                         OBJ.SelectionStart = t - 1
                         OBJ.SelectionLength = 0
-                        i -= CType(1, Int16)
+                        i -= 1
                     Loop
                     Beep()
                 End If
@@ -187,7 +187,7 @@ Partial Public Class Win
                     End If
                     OS += ":"
                     If (ii Mod 60) < 10 Then OS += "0"
-                    OS += (CType((ii Mod 60), Integer)).ToString
+                    OS += (ii Mod 60).ToString
                     PR_ChT.Text = OS
                     PR_ChT_CHG = False
                 End If
@@ -395,8 +395,8 @@ Partial Public Class Win
                 CON.Close()
             End Try
             For Each LDV_Zar_ID In LDV_Stan.Keys
-                Dim t1() As String = LDV_Zar_ID.Split(CType("|", Char))
-                Dim T5() As String = CType(LDV_Stan.Item(LDV_Zar_ID), String).Split(CType("|", Char))
+                Dim t1() As String = LDV_Zar_ID.Split("|"c)
+                Dim T5() As String = CType(LDV_Stan.Item(LDV_Zar_ID), String).Split("|"c)
                 Dim Itm As ListViewItem = New ListViewItem(New String() {LDV_TV_ID, t1(0) + t1(1), t1(2), T5(0), T5(1)})
                 Itm.UseItemStyleForSubItems = False
                 Itm.SubItems(0).BackColor = Color.LightYellow

@@ -38,7 +38,7 @@ Partial Public Class Win
                 If PRchg(17) Then sSQL &= DD("AddDays=" + Str(Val(PR_AddDays.Text)), False)
                 If PRchg(Max_PR) Then sSQL &= DD("AddMonths=" + Str(Val(PR_AddMonths.Text)), False)
                 ' Val ignores the locale, so "2,5" is read as 2 while "2.5" stays 2.5.
-                If PRchg(13) Then sSQL &= DD("FlyInterval=" + Str(CDbl(Val(PR_Fly.Text))), False)
+                If PRchg(13) Then sSQL &= DD("FlyInterval=" + Str(Val(PR_Fly.Text)), False)
                 If PRchg(7) Then
                     sSQL &= DD("SourceDir=@SourceDir", False)
                     CMD.Parameters.AddWithValue("@SourceDir", PR_dir.Text)

@@ -167,7 +167,7 @@ Partial Public Class Win
             MaxSub += 1
             SQL += _
                 "INSERT INTO Pages (TV_ID, SCH_ID, PageNum, PageSubNum, SourceDir, SourceFile) VALUES (@TV_ID, @SCH_ID, " + _
-                PGnum.ToString + ", " + MaxSub.ToString + ", @SourceDir, 'P" + PGnum.ToString + CType(Chr(64 + MaxSub), String) + ".pg'); " + CRLF
+                PGnum.ToString + ", " + MaxSub.ToString + ", @SourceDir, 'P" + PGnum.ToString + Chr(64 + MaxSub) + ".pg'); " + CRLF
             PGdim -= 1
             If PGdim <= 0 Then Exit While
         End While
