@@ -127,7 +127,7 @@ Partial Public Class Win : Inherits System.Windows.Forms.Form
                     If (Not Nul(15)) And (Not Int(7) = REC("BLink")) Then Nul(15) = True
                     If (Not Nul(16)) And (Not Blg(0) = REC("AttrE")) Then Nul(16) = True
                     If (Not Nul(17)) And (Not Blg(1) = REC("AttrN")) Then Nul(17) = True
-                    If (Not Nul(Max_PR)) And (Not Blg(2) = REC("AttrS")) Then Nul(Max_PR) = True
+                    If (Not Nul(18)) And (Not Blg(2) = REC("AttrS")) Then Nul(18) = True
                     If (Not Nul(19)) And (Not Blg(3) = REC("AttrH")) Then Nul(19) = True
                     If (Not Nul(20)) And (Not Blg(4) = REC("AttrU")) Then Nul(20) = True
                     If (Not Nul(21)) And (Not Blg(5) = REC("AttrI")) Then Nul(21) = True
@@ -197,7 +197,7 @@ Partial Public Class Win : Inherits System.Windows.Forms.Form
         ' checked or unchecked one.
         If Nul(16) Then PR_EP.CheckState = CheckState.Indeterminate Else PR_EP.Checked = Blg(0)
         If Nul(17) Then PR_NF.CheckState = CheckState.Indeterminate Else PR_NF.Checked = Blg(1)
-        If Nul(Max_PR) Then PR_SU.CheckState = CheckState.Indeterminate Else PR_SU.Checked = Blg(2)
+        If Nul(18) Then PR_SU.CheckState = CheckState.Indeterminate Else PR_SU.Checked = Blg(2)
         If Nul(19) Then PR_HS.CheckState = CheckState.Indeterminate Else PR_HS.Checked = Blg(3)
         If Nul(20) Then PR_UP.CheckState = CheckState.Indeterminate Else PR_UP.Checked = Blg(4)
         If Nul(21) Then PR_IS.CheckState = CheckState.Indeterminate Else PR_IS.Checked = Blg(5)

@@ -886,7 +886,7 @@ Partial Public Class Win
         Me.PR_UP.Location = New System.Drawing.Point(240, 208)
         Me.PR_UP.Name = "PR_UP"
         Me.PR_UP.Size = New System.Drawing.Size(160, 16)
-        Me.PR_UP.TabIndex = Max_PR
+        Me.PR_UP.TabIndex = 18
         Me.PR_UP.Text = "Update - Novější informace"
         '
         'Label28

@@ -64,7 +64,7 @@ Partial Public Class Win
         ' same place.
         CZOrig = CType("áčďéěíľňóřšťúůýžÁČĎÉĚÍĽŇÓŘŠŤÚŮÝŽ", Char())
         CZdest = CType("acdeeilnorstuuyzACDEEILNORSTUUYZ", Char())
-        TG = New TTX2GIF("Lucida Console", FontStyle.Bold, 17, 12, Max_PR, -2, 2)
+        TG = New TTX2GIF("Lucida Console", FontStyle.Bold, 17, 12, 18, -2, 2)
         ' VB array bounds are upper bounds, so this gives 1000 elements, indices 0 to 999.
         TTX_IF = New Integer(999) {}
         TTX_IF0 = New Integer(999) {}
@@ -81,7 +81,7 @@ Partial Public Class Win
         PR_flag2 = True
         MaxLinks = False
         ' 19 flags, indices 0 to 18.
-        PRchg = New Boolean(18) {}
+        PRchg = New Boolean(Max_PR) {}
         PR_InitDone = False
         CL_Check = True
         DD_ = False

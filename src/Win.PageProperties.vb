@@ -36,7 +36,7 @@ Partial Public Class Win
                 ' gives 0 for empty or non-numeric text, and Str always uses a period as the
                 ' decimal separator, e.g. "12x" becomes " 12".
                 If PRchg(17) Then sSQL &= DD("AddDays=" + Str(Val(PR_AddDays.Text)), False)
-                If PRchg(Max_PR) Then sSQL &= DD("AddMonths=" + Str(Val(PR_AddMonths.Text)), False)
+                If PRchg(18) Then sSQL &= DD("AddMonths=" + Str(Val(PR_AddMonths.Text)), False)
                 ' Val ignores the locale, so "2,5" is read as 2 while "2.5" stays 2.5.
                 If PRchg(13) Then sSQL &= DD("FlyInterval=" + Str(Val(PR_Fly.Text)), False)
                 If PRchg(7) Then
@@ -283,7 +283,7 @@ Partial Public Class Win
             If PR_InitDone Then
                 Val_NUM(PR_AddMonths, 5, -9223372036854775807L, Long.MaxValue)
                 PRchg(0) = True
-                PRchg(Max_PR) = True
+                PRchg(18) = True
                 PR_AddMonths.BackColor = Color.LightYellow
                 BPR_Save.Enabled = True
             End If
